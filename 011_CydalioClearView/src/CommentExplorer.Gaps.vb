@@ -1,4 +1,4 @@
-' CommentExplorer: members its own code uses and no file of the first commit holds (issue 12).
+' CommentExplorer: members its own code uses and no file of the first commit holds.
 
 Partial Public Class CommentExplorer
 
@@ -36,7 +36,7 @@ Partial Public Class CommentExplorer
         MyItem.Image = MyIcon.ToBitmap()
     End Sub
 
-    ' The current pivot table's cell notes (the grid's Add Cell note), listed under the comments (issue 25): each note's
+    ' The current pivot table's cell notes (the grid's Add Cell note), listed under the comments: each note's
     ' cell and text; its menu edits the picked note through the window's note dialog, as the grid's Edit Cell note asks
     ' for it (EditComments), or removes it. No piece of the explorer holds such a list.
     Friend WithEvents ListCellNotes As ListView

@@ -1,4 +1,4 @@
-' CubeObjectsExplorer: what its sources' menus need and no file of the first commit holds (issue 24).
+' CubeObjectsExplorer: what its sources' menus need and no file of the first commit holds.
 
 Partial Public Class CubeObjectsExplorer
 

@@ -1,4 +1,4 @@
-' DataOlapReport: members its own code uses and no file of the first commit holds (issue 12).
+' DataOlapReport: members its own code uses and no file of the first commit holds.
 
 Partial Public Class DataOlapReport
 

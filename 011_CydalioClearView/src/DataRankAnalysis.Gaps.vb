@@ -1,4 +1,4 @@
-' DataRankAnalysis: members its callers use and no file of the first commit holds (issue 12).
+' DataRankAnalysis: members its callers use and no file of the first commit holds.
 
 Partial Public Class DataRankAnalysis
 

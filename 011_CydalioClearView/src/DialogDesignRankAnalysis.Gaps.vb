@@ -1,4 +1,4 @@
-' DialogDesignRankAnalysis: members its own code uses and no file of the first commit holds (issue 12).
+' DialogDesignRankAnalysis: members its own code uses and no file of the first commit holds.
 ' The designer lays out the cube tabs (PageDimensions, PageMeasures, PageSets) and the five data panels
 ' (SPRowData, SPStartMemberData, SPEndMemberData, SPMeasureData, SPFilterData); these members fill them
 ' and hand the chosen items to the rank analysis.

@@ -1,4 +1,4 @@
-' DialogLinkedParameters: members its own code uses and no file of the first commit holds (issue 12).
+' DialogLinkedParameters: members its own code uses and no file of the first commit holds.
 
 Imports Cydalio.Solutions
 

@@ -1,4 +1,4 @@
-' DialogOptions: members its own code uses and no file of the first commit holds (issue 12).
+' DialogOptions: members its own code uses and no file of the first commit holds.
 ' The dialog's InitializeComponent (DIALOGOPTIONS.Designer.vb) lays out the style, tab, tooltip,
 ' tabs, Excel and language options; these members fill them from the main window and apply them to it.
 

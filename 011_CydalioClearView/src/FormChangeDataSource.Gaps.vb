@@ -1,4 +1,4 @@
-' FormChangeDataSource: members its own code uses and no file of the first commit holds (issue 12).
+' FormChangeDataSource: members its own code uses and no file of the first commit holds.
 ' The designer lays out a find group (the data source to look for), a replace group (the one to use
 ' instead) and a scan group (the solution's report panels, ticked to be changed).
 

@@ -1,4 +1,4 @@
-' GraphSeriesStyleSource: members its own code uses and no file of the first commit holds (issue 12).
+' GraphSeriesStyleSource: members its own code uses and no file of the first commit holds.
 
 Imports C1.Win.C1InputPanel
 

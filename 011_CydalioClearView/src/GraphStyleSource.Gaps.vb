@@ -1,4 +1,4 @@
-' GraphStyleSource: members its own code uses and no file of the first commit holds (issue 12).
+' GraphStyleSource: members its own code uses and no file of the first commit holds.
 
 Partial Public Class GraphStyleSource
 

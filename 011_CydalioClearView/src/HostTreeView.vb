@@ -1,6 +1,6 @@
 Public Class HostTreeView
     Inherits C1.Win.C1InputPanel.InputControlHost
-    ' The host makes the control it hosts (issue 13: without it the designer's host held none).
+    ' The host makes the control it hosts (without it the designer's host held none).
     Public Sub New()
         MyBase.New(New System.Windows.Forms.TreeView())
     End Sub

@@ -1,7 +1,7 @@
 Imports Cydalio.Olap.Data
 
 ' IconSetRuleSource: members its own code uses and no file of the first commit holds, and a plain InitialiseIcons (the
-' first commit's, IconSetRuleSource.3.vb, rests on another design of the rules dialog) (issue 25).
+' first commit's, IconSetRuleSource.3.vb, rests on another design of the rules dialog).
 Partial Public Class IconSetRuleSource
 
     ''' <summary>The rule's heading (New clears its suffix).</summary>

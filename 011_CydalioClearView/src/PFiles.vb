@@ -1,4 +1,4 @@
-' PFiles: file and folder names the program makes (issue 12). CommentExplorer.CommentFile asks it for
+' PFiles: file and folder names the program makes. CommentExplorer.CommentFile asks it for
 ' a folder name of its own under the comments work folder; every name it gives is a new GUID, whatever
 ' the two switches its caller passes.
 

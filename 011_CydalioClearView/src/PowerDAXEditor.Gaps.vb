@@ -1,7 +1,7 @@
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Olap.Data
 
-' PowerDAXEditor: members its own code uses and no file of the first commit holds (issue 12).
+' PowerDAXEditor: members its own code uses and no file of the first commit holds.
 
 Partial Public Class PowerDAXEditor
 

@@ -1,4 +1,4 @@
-' PowerMDXDesigner: plain versions of the members the built form needs (issue 12). The first commit's bodies of these
+' PowerMDXDesigner: plain versions of the members the built form needs. The first commit's bodies of these
 ' members were written for another design of the form (list views, viewers, history module and ribbon groups its
 ' designer does not hold) and rest in Left out. The designer lays out the cube tabs (PageDimensions, PageMeasures,
 ' PageSets), the data panels (SPRowData, SPColumnData, SPFilterData, SPSubcube), the function panels (SPRowFunctions,

@@ -1,4 +1,4 @@
-' PowerMDXEditor: members its own code uses and no file of the first commit holds (issue 12).
+' PowerMDXEditor: members its own code uses and no file of the first commit holds.
 
 Imports Cydalio.Olap.Data
 Imports Cydalio.Win.OLAP

@@ -1,9 +1,9 @@
 
 Partial Public Class PowerPanels
 
-' The paste handlers of another design (lead's decision, issue 12): they hand the copied members to
+' The paste handlers of another design: they hand the copied members to
 ' CVReportSheet.OnPasteMembers, whose work rests on the sheet's drop pieces 005 left out (SmartPanel.Measures
-' exists nowhere); OnMenuPaste only reaches OnRBPastePanel, which stands in PowerPanels.136.vb (issue 27).
+' exists nowhere); OnMenuPaste only reaches OnRBPastePanel, which stands in PowerPanels.136.vb.
 
     Friend Sub OnRBPastePanelMembers(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim bCheck As Boolean

@@ -1,4 +1,4 @@
-' PowerPanels: a member the repository's Publish needs and no file of the first commit holds (issue 29).
+' PowerPanels: a member the repository's Publish needs and no file of the first commit holds.
 
 Imports Cydalio.Win.OLAP.Source
 

@@ -1,4 +1,4 @@
-' PowerSQLEditor: members its own code uses and no file of the first commit holds (issue 12).
+' PowerSQLEditor: members its own code uses and no file of the first commit holds.
 
 Imports Cydalio.Common.Constants
 

@@ -1,7 +1,7 @@
 Imports Cydalio.Common
 Imports Cydalio.BIAnalysis.Segmentation
 
-' PowerSegmentation: members its own code uses and no file of the first commit holds (issue 12).
+' PowerSegmentation: members its own code uses and no file of the first commit holds.
 
 Partial Public Class PowerSegmentation
 

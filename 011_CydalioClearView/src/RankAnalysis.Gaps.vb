@@ -1,5 +1,5 @@
 ' Left out (README): the rank analysis form (the Solutions explorer opens DialogDesignRankAnalysis): nothing that builds creates it.
-' RankAnalysis: members its own code uses and no file of the first commit holds (issue 12).
+' RankAnalysis: members its own code uses and no file of the first commit holds.
 
 Partial Public Class RankAnalysis
 

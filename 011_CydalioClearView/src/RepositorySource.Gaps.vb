@@ -1,4 +1,4 @@
-' RepositorySource: members its own code uses and no file of the first commit holds (issues 12, 29).
+' RepositorySource: members its own code uses and no file of the first commit holds.
 
 Partial Public Class RepositorySource
 
