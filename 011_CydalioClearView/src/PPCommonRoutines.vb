@@ -11,13 +11,13 @@ Partial Module PPCommonRoutines
     ''' The form style of a colour scheme: the 2007 and 2010 Office blue, silver and black.
     ''' </summary>
     Friend Function FormSkin(ByVal MyValue As Cydalio.Common.Constants.ColorSchemaEnum) As C1.Win.C1Ribbon.VisualStyle
-        Select Case CInt(MyValue)
-            Case 0 : Return C1.Win.C1Ribbon.VisualStyle.Office2007Blue
-            Case 1 : Return C1.Win.C1Ribbon.VisualStyle.Office2007Silver
-            Case 2 : Return C1.Win.C1Ribbon.VisualStyle.Office2007Black
-            Case 3 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Blue
-            Case 4 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Silver
-            Case 5 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Black
+        Select Case MyValue
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Blue : Return C1.Win.C1Ribbon.VisualStyle.Office2007Blue
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Silver : Return C1.Win.C1Ribbon.VisualStyle.Office2007Silver
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Black : Return C1.Win.C1Ribbon.VisualStyle.Office2007Black
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Blue2010 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Silver2010 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Silver
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Black2010 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Black
         End Select
         Return C1.Win.C1Ribbon.VisualStyle.Custom
     End Function
