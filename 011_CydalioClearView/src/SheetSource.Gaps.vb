@@ -283,7 +283,7 @@ Partial Public Class SheetSource
         Dim MyPivotGraphSetting As Cydalio.Common.Graph.PivotGraphSetting = GetPivotGraphSetting(Cydalio.Solutions.CurrentMemberGraphType.PowerGraph)
         If MyPivotMeasures Is Nothing OrElse MyPivotMeasures.Count = 0 OrElse MyPivotGraphSetting Is Nothing Then Exit Sub
         If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
-        Dim MyPivotGraph As Cydalio.Win.OLAP.PivotGraph = MyPivotTable.GetPivotGraph(CType(MyPivotGraphSetting.Clone(), Cydalio.Common.Graph.PivotGraphSetting), MyPivotMeasures, New Cydalio.Olap.Data.PivotMeasures)
+        Dim MyPivotGraph As Cydalio.Win.OLAP.PivotGraph = MyPivotTable.GetPivotGraph(MyPivotGraphSetting.Clone(), MyPivotMeasures, New Cydalio.Olap.Data.PivotMeasures)
         If MyPivotGraph Is Nothing Then Exit Sub
         MyPivotGraph.ImageList16 = Me.ImageList16
         MyPivotGraph.Initialise()
