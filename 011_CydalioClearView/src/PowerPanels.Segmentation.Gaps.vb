@@ -151,8 +151,7 @@ Partial Public Class PowerPanels
         Dim MyCells As ISegmentationCell() = MySegmentation.SegmentationCells.Cast(Of ISegmentationCell)().ToArray()
         Dim MyPanels As New List(Of ReportPanelType)
         For Each MySegment As String In MyCells.Select(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MyType)).Distinct().OrderBy(Function(s) s)
-            Dim MySegmentName As String = MySegment
-            MyPanels.Add(SegmentPanel(MySource, MyMeasure, MySegmentName & " Segment", MyCells.Where(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MyType) = MySegmentName)))
+            MyPanels.Add(SegmentPanel(MySource, MyMeasure, MySegment & " Segment", MyCells.Where(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MyType) = MySegment)))
         Next
         Dim MySheets As New ReportSheetTypes
         If MyName.StartsWith("RBSEGConnectToSheets") Then
