@@ -831,7 +831,7 @@ Namespace BIAnalysis.RankStability
                 End If
             Catch ex As Exception
                 ' If extraction throws, the input comes back as is behind the "WITH|" prefix.
-                lsWithMdxes = CType("WITH|" + MyWithMdx + "|", String)
+                lsWithMdxes = "WITH|" + MyWithMdx + "|"
             End Try
 
             Return lsWithMdxes

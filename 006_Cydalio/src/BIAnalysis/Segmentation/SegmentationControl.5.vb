@@ -151,7 +151,7 @@ Namespace BIAnalysis.Segmentation
                 If bolHasSeries AndAlso bolHasCaption Then
                     ' Assigning to the property name sets the return value: the first series'
                     ' caption.
-                    PanelCaption = CType(myPanel.CPHeaders.Item(0).Text, String)
+                    PanelCaption = myPanel.CPHeaders.Item(0).Text
                 Else
                     Return "PowerPanels"
                 End If

@@ -12,7 +12,7 @@ Namespace Olap.Data
         ''' </summary>
         Public Function Add(ByVal MyCategory As PivotGroupSetter) As Integer
             If CheckingExistingItem(CType(MyCategory.UniqueName, String), CType(MyCategory.MeasureName, String)) Then
-                Return MyBase.IndexOf(Me(CType(MyCategory.UniqueName, String), CType(MyCategory.MeasureName, String)))
+                Return MyBase.IndexOf(Me(MyCategory.UniqueName, MyCategory.MeasureName))
             Else
                 ' Inserting at Count appends, so the new item's index is Count - 1; with three
                 ' stored items it lands at index 3.

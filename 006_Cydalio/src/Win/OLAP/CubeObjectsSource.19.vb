@@ -60,7 +60,7 @@ Partial Public Class CubeObjectsSource
                 CurNode.Nodes.Add(NewNode)
                 ' The placeholder child makes a member with children show as expandable before its
                 ' children are loaded.
-                bError = CType(Member.ChildCount, Long) > 0
+                bError = Member.ChildCount > 0
                 If bError = True Then
                     NewNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                 End If

@@ -172,7 +172,7 @@ Partial Public Class CubeObjectsSource
 
                 ' Measures are defined against the cube's calculated-members hierarchy, not a
                 ' hierarchy taken from the Tag.
-                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, CType(Me.Cube.MeasureHeirarchy, Hierarchy), ImageList, ColorSchema, CType(Me, ISuperToolTip))
+                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, Me.Cube.MeasureHeirarchy, ImageList, ColorSchema, CType(Me, ISuperToolTip))
                 Try
                     dlgPivotCalculatedMember.CalculatedMember = Nothing
                     dlgPivotCalculatedMember.ShowDialog(Me)
@@ -188,7 +188,7 @@ Partial Public Class CubeObjectsSource
 
                 If Not oCalculatedMember Is Nothing Then
                     ' The conversion can yield Nothing, and in that case nothing is added.
-                    oNewMeasure = CType(oCalculatedMember.GetMeasure(oMeasureGroup), Measure)
+                    oNewMeasure = oCalculatedMember.GetMeasure(oMeasureGroup)
 
                     If oNewMeasure Is Nothing Then
                         Return

@@ -177,7 +177,7 @@ Partial Public Class CubeObjectsSource
                     Exit Sub
                 End If
                 myRes = False
-                MyDialogPivotCalculatedMember = New Cydalio.Win.OLAP.Source.DialogPivotCalculatedMember(Me, objectSelectedNode, CType(Me.ImageList, System.Windows.Forms.ImageList), Me.ColorSchema, Me)
+                MyDialogPivotCalculatedMember = New Cydalio.Win.OLAP.Source.DialogPivotCalculatedMember(Me, objectSelectedNode, Me.ImageList, Me.ColorSchema, Me)
                 Try
                     MyDialogPivotCalculatedMember.LoadCalculatedMember(objectSelectedNode)
                     MyDialogPivotCalculatedMember.ShowDialog(Me)
@@ -203,7 +203,7 @@ Partial Public Class CubeObjectsSource
                     Exit Sub
                 End If
                 mySetRes = False
-                myFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, selectedCalculatedSet, CType(Me.ImageList, System.Windows.Forms.ImageList), Me.ColorSchema, Me)
+                myFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, selectedCalculatedSet, Me.ImageList, Me.ColorSchema, Me)
                 Try
                     myFormCalculatedSet.LoadCalculatedSet(selectedCalculatedSet)
                     myFormCalculatedSet.ShowDialog(Me)

@@ -25,7 +25,7 @@ Partial Public Class CubeObjectsSource
 
         MyMember = CType(MyMenu.Tag, Connectors.Olap.CalculatedMember)
 
-        myHier = DirectCast(MyMember.Hierarchy, Connectors.Olap.Hierarchy)
+        myHier = MyMember.Hierarchy
 
         ' A member without a parent hierarchy gets no editor.
         If myHier Is Nothing Then Exit Sub
@@ -53,7 +53,7 @@ Partial Public Class CubeObjectsSource
         If MyMenu.Tag.GetType IsNot GetType(Cydalio.Connectors.Olap.CalculatedSet) Then Exit Sub
 
         MySet = CType(MyMenu.Tag, Connectors.Olap.CalculatedSet)
-        myHier = DirectCast(MySet.Heirarchy, Connectors.Olap.Hierarchy)
+        myHier = MySet.Heirarchy
         If myHier Is Nothing Then Exit Sub
         Dim x As Boolean = False
 

@@ -277,7 +277,7 @@ Partial Public MustInherit Class PivotGraph
         ' chart instead of the previous series.
         ClearGraph()
         If CType(Me.PivotGraphData, PivotGraphData).Data Is Nothing Then Return
-        If CType(Me.PivotGraphData, PivotGraphData).Data.Length <= 0 Then Return
+        If Me.PivotGraphData.Data.Length <= 0 Then Return
         SetGraphProperties()
         ' Series are created and filled with data, then the axes and styles are set. The redraw
         ' comes last, after every other setting is applied.

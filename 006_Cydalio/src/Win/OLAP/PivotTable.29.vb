@@ -26,7 +26,7 @@ Partial Public MustInherit Class PivotTable
             Dim res As Boolean
             ' DirectCast lets Nothing through, which the check below handles, but a stored object
             ' of another type throws InvalidCastException.
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageLeft"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageLeft")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CBool(Prop.Value())
             Else
@@ -56,7 +56,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageRight() As Boolean
         Get
             Dim res As Boolean
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageRight"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageRight")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CBool(Prop.Value())
             Else
@@ -84,7 +84,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumTopSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumTopSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertSumTopSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -103,7 +103,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumBottomSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumBottomSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertSumBottomSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -120,7 +120,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumLeftSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumLeftSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertSumLeftSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -137,7 +137,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumRightSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumRightSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertSumRightSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -158,7 +158,7 @@ Partial Public MustInherit Class PivotTable
    Public Property InsertAverageTopSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageTopSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageTopSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -175,7 +175,7 @@ Partial Public MustInherit Class PivotTable
    Public Property InsertAverageBottomSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageBottomSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageBottomSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -192,7 +192,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageLeftSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageLeftSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageLeftSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -209,7 +209,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageRightSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageRightSelected"), PivotProperty)
+            Dim Prop As PivotProperty = PivotProperties("InsertAverageRightSelected")
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else

@@ -95,9 +95,9 @@ Namespace Win.OLAP
                     HasGroup = MySmartPanel.CPHeaders.Count > 0
                     If HasGroup Then
                         ' Only the first header's text is used as the caption.
-                        MyImageKey = IIf(String.IsNullOrEmpty(CStr(MySmartPanel.CPHeaders(0).Text)), False, True)
+                        MyImageKey = IIf(String.IsNullOrEmpty(MySmartPanel.CPHeaders(0).Text), False, True)
                         If MyImageKey Then
-                            Return CStr(MySmartPanel.CPHeaders(0).Text)
+                            Return MySmartPanel.CPHeaders(0).Text
                         End If
                     End If
                 End If

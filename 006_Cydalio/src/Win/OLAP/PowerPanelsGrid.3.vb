@@ -134,7 +134,7 @@ Namespace Win.OLAP
             ' A saved entry counts as absent when it is missing, has a null Value, or holds an
             ' empty string. In that case the defaults are built and then stored with BuildString,
             ' so the next call takes the ParseString branch instead.
-            segmentOption = CType(Me.PivotStyles("FixedRowHeaderStyle"), PivotStyle)
+            segmentOption = Me.PivotStyles("FixedRowHeaderStyle")
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedRowHeaderStyle")
                 ' The font is copied from the grid's Font at the time of the call. Once saved, a
@@ -158,7 +158,7 @@ Namespace Win.OLAP
 
             ' The Line variants use a fixed light blue fill (234, 239, 247) and a blue border
             ' (152, 186, 230) instead of system colors, so they do not follow the Windows theme.
-            segmentOption = CType(Me.PivotStyles("FixedRowHeaderStyleLine"), PivotStyle)
+            segmentOption = Me.PivotStyles("FixedRowHeaderStyleLine")
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedRowHeaderStyleLine")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -176,7 +176,7 @@ Namespace Win.OLAP
                 cell1.ParseString(segmentOption.Value.ToString())
             End If
 
-            segmentOption = CType(Me.PivotStyles("FixedColumnHeaderStyle"), PivotStyle)
+            segmentOption = Me.PivotStyles("FixedColumnHeaderStyle")
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedColumnHeaderStyle")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -196,7 +196,7 @@ Namespace Win.OLAP
                 cell1.ParseString(segmentOption.Value.ToString())
             End If
 
-            segmentOption = CType(Me.PivotStyles("FixedColumnHeaderStyleLine"), PivotStyle)
+            segmentOption = Me.PivotStyles("FixedColumnHeaderStyleLine")
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedColumnHeaderStyleLine")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -216,7 +216,7 @@ Namespace Win.OLAP
 
             ' The data style uses the window background. Unlike the header styles, it does not set
             ' WordWrap, so the grid's own setting applies.
-            segmentOption = CType(Me.PivotStyles("DataStyle"), PivotStyle)
+            segmentOption = Me.PivotStyles("DataStyle")
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("DataStyle")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)

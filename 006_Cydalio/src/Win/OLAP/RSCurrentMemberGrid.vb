@@ -526,7 +526,7 @@ Public Class RSCurrentMemberGrid
 
             ' Existing named styles are reused. Missing ones, and the colour styles, are built from
             ' fixed values here.
-            styleH = CType(MyOlapGrid.Styles("FixedRowHeaderStyle"), CellStyle)
+            styleH = MyOlapGrid.Styles("FixedRowHeaderStyle")
             If styleH Is Nothing Then
                 styleH = MyOlapGrid.Styles.Add("FixedRowHeaderStyle")
                 styleH.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
@@ -535,7 +535,7 @@ Public Class RSCurrentMemberGrid
                 styleH.TextAlign = TextAlignEnum.CenterCenter
             End If
 
-            styleTo = CType(MyOlapGrid.Styles("FixedColumnHeaderStyle"), CellStyle)
+            styleTo = MyOlapGrid.Styles("FixedColumnHeaderStyle")
             If styleTo Is Nothing Then
                 styleTo = MyOlapGrid.Styles.Add("FixedColumnHeaderStyle")
                 styleTo.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
@@ -544,7 +544,7 @@ Public Class RSCurrentMemberGrid
                 styleTo.TextAlign = TextAlignEnum.LeftCenter
             End If
 
-            style = CType(MyOlapGrid.Styles("DataStyle"), CellStyle)
+            style = MyOlapGrid.Styles("DataStyle")
             If style Is Nothing Then
                 style = MyOlapGrid.Styles.Add("DataStyle")
                 style.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
@@ -554,7 +554,7 @@ Public Class RSCurrentMemberGrid
                 style.Border.Color = System.Drawing.SystemColors.Control
             End If
 
-            styleRank = CType(MyOlapGrid.Styles("DataStyle_SKYBLUE"), CellStyle)
+            styleRank = MyOlapGrid.Styles("DataStyle_SKYBLUE")
             If styleRank Is Nothing Then styleRank = MyOlapGrid.Styles.Add("DataStyle_SKYBLUE")
             styleRank.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleRank.BackColor = System.Drawing.Color.SkyBlue
@@ -562,7 +562,7 @@ Public Class RSCurrentMemberGrid
             styleRank.TextAlign = TextAlignEnum.RightCenter
             styleRank.Border.Color = System.Drawing.SystemColors.Control
 
-            styleDown = CType(MyOlapGrid.Styles("DataStyle_RED"), CellStyle)
+            styleDown = MyOlapGrid.Styles("DataStyle_RED")
             If styleDown Is Nothing Then styleDown = MyOlapGrid.Styles.Add("DataStyle_RED")
             styleDown.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleDown.BackColor = System.Drawing.Color.Red
@@ -570,7 +570,7 @@ Public Class RSCurrentMemberGrid
             styleDown.TextAlign = TextAlignEnum.RightCenter
             styleDown.Border.Color = System.Drawing.SystemColors.Control
 
-            styleUp = CType(MyOlapGrid.Styles("DataStyle_GREEN"), CellStyle)
+            styleUp = MyOlapGrid.Styles("DataStyle_GREEN")
             If styleUp Is Nothing Then styleUp = MyOlapGrid.Styles.Add("DataStyle_GREEN")
             styleUp.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleUp.BackColor = System.Drawing.Color.ForestGreen
@@ -578,7 +578,7 @@ Public Class RSCurrentMemberGrid
             styleUp.TextAlign = TextAlignEnum.RightCenter
             styleUp.Border.Color = System.Drawing.SystemColors.Control
 
-            styleP2Y = CType(MyOlapGrid.Styles("DataStyle_LemonChiffon"), CellStyle)
+            styleP2Y = MyOlapGrid.Styles("DataStyle_LemonChiffon")
             If styleP2Y Is Nothing Then styleP2Y = MyOlapGrid.Styles.Add("DataStyle_LemonChiffon")
             styleP2Y.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleP2Y.BackColor = System.Drawing.Color.LemonChiffon

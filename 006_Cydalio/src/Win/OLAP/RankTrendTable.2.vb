@@ -44,7 +44,7 @@ Partial Public MustInherit Class RankTrendTable
             mvarCurrentHistoryIndex = mvarPivotHistory.Index
             If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
                 If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                mvarRSData = CType(mvarPivotHistory.Tag, RSData).Clone
                 Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
@@ -92,7 +92,7 @@ Partial Public MustInherit Class RankTrendTable
             mvarCurrentHistoryIndex = mvarPivotHistory.Index
             If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
                 If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                mvarRSData = CType(mvarPivotHistory.Tag, RSData).Clone
                 Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
@@ -113,7 +113,7 @@ Partial Public MustInherit Class RankTrendTable
             mvarCurrentHistoryIndex = mvarPivotHistory.Index
             If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
                 If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                mvarRSData = CType(mvarPivotHistory.Tag, RSData).Clone
                 Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True

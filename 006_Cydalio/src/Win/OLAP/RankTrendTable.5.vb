@@ -91,8 +91,8 @@ Partial Public MustInherit Class RankTrendTable
                 ' Only the first insight's header is used. No insights or an empty header falls
                 ' back to the default caption.
                 If sp.CPHeaders.Count > 0 Then
-                    If Not String.IsNullOrEmpty(CStr(sp.CPHeaders(0).Text)) Then
-                        Return CStr(sp.CPHeaders(0).Text)
+                    If Not String.IsNullOrEmpty(sp.CPHeaders(0).Text) Then
+                        Return sp.CPHeaders(0).Text
                     End If
                 End If
             End If
@@ -104,7 +104,7 @@ Partial Public MustInherit Class RankTrendTable
         Get
             ' A missing property or one with no value reads as False, so a switch is off until it
             ' has been saved.
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowStatistics"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowStatistics")
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = CBool(prop.Value)
@@ -122,7 +122,7 @@ Partial Public MustInherit Class RankTrendTable
     End Property
     Public Property ShowRankBehaviour() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankBehaviour"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowRankBehaviour")
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = CBool(prop.Value)
@@ -138,7 +138,7 @@ Partial Public MustInherit Class RankTrendTable
     End Property
     Public Property ShowRankTrend() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankTrend"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowRankTrend")
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = CBool(prop.Value)
@@ -154,7 +154,7 @@ Partial Public MustInherit Class RankTrendTable
     End Property
     Public Property ShowDataBehaviour() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataBehaviour"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowDataBehaviour")
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = CBool(prop.Value)
@@ -170,7 +170,7 @@ Partial Public MustInherit Class RankTrendTable
     End Property
     Public Property ShowDataTrend() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataTrend"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowDataTrend")
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = CBool(prop.Value)

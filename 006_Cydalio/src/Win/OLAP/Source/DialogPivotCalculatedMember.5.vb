@@ -48,7 +48,7 @@ Partial Public Class DialogPivotCalculatedMember
                     IsValidName = False
                     Exit Function
                 End If
-                Expression = CType(Pivot.ParserBuilder.ParserObjects(ParserObjectEnum.CalculatedMember), ParserObjects)
+                Expression = Pivot.ParserBuilder.ParserObjects(ParserObjectEnum.CalculatedMember)
                 ' With no calculated members in the parser, any name is accepted, including an
                 ' empty one.
                 If Expression Is Nothing Then

@@ -99,11 +99,11 @@ Namespace Win.OLAP.Source
         End Property
 
         Private Shared Function ConditionOf(ByVal MyCombo As C1.Win.C1InputPanel.InputComboBox) As SearchConditionTypeEnum
-            Return CType([Enum].Parse(GetType(SearchConditionTypeEnum), CStr(MyCombo.Text)), SearchConditionTypeEnum)
+            Return CType([Enum].Parse(GetType(SearchConditionTypeEnum), MyCombo.Text), SearchConditionTypeEnum)
         End Function
 
         Private Shared Function ConnectorOf(ByVal MyCombo As C1.Win.C1InputPanel.InputComboBox) As SearchOperatorTypeEnum
-            Return If(CStr(MyCombo.Text) = "Or", SearchOperatorTypeEnum.OperatorOr, SearchOperatorTypeEnum.OperatorAnd)
+            Return If(MyCombo.Text = "Or", SearchOperatorTypeEnum.OperatorOr, SearchOperatorTypeEnum.OperatorAnd)
         End Function
 
         ' Lists the members the search finds, ticked, for the user to keep or drop.

@@ -44,7 +44,7 @@ Namespace Win.OLAP.Source
 
             If Me.mvarCaller Is Nothing Then Return False
 
-            _MyName = CStr(Me.TextBoxMemberName.Text)
+            _MyName = Me.TextBoxMemberName.Text
 
             Select Case True
 
@@ -148,7 +148,7 @@ Namespace Win.OLAP.Source
             Dim _BreakCondition As Boolean
 
             If Me.mvarHierarchy Is Nothing Then Return False
-            _MyName = CStr(Me.TextBoxMemberName.Text)
+            _MyName = Me.TextBoxMemberName.Text
 
             If Me.mvarHierarchy Is Nothing Then Return False
             ' Checked before iterating, so an empty list returns False without walking it.

@@ -72,13 +72,13 @@ Namespace Win.OLAP.Source
 
             mvarCaller = MyCaller
             mvarNamedSet = MyNamedSet
-            mvarCube = CType(mvarNamedSet.Cube, Cydalio.Connectors.Olap.Cube)
+            mvarCube = mvarNamedSet.Cube
             ImageList16 = MyImageList16
             mvarDialogOk = False
             Me.TextBoxMemberName.Text = mvarNamedSet.Name
             ' The container must be a NamedSetGroup or this cast throws; if it is Nothing, reading
             ' its Name on the next line fails instead.
-            mvarNamedSetGroup = CType(mvarNamedSet.NamedSetGroup, Cydalio.Connectors.Olap.NamedSetGroup)
+            mvarNamedSetGroup = mvarNamedSet.NamedSetGroup
             Me.TextGroup.Text = mvarNamedSetGroup.Name
             Me.AllowDrop = True
 
