@@ -311,7 +311,7 @@ Partial Public Class AdomdPivotTable
 
                             ' Actions are looked up by the measure's unique name, at cell
                             ' scope, for every invocation type.
-                            DrillThroughActions = CType(Me.Cube.GetActions(Cell.PivotMeasure.Measure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cells, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All), Cydalio.Connectors.Olap.Actions)
+                            DrillThroughActions = Me.Cube.GetActions(Cell.PivotMeasure.Measure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cells, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
 
                             If DrillThroughActions IsNot Nothing Then
                                 If DrillThroughActions.Count > 0 Then
@@ -379,7 +379,7 @@ Partial Public Class AdomdPivotTable
                 ' prepared for Add.
                 If Me.HasCellNote(MyMouseRow, MyMouseCol) Then
 
-                    CellNote = CType(Me.PivotData.PivotCellNotes.Item(MyMouseRow, MyMouseCol), PivotCellNote)
+                    CellNote = Me.PivotData.PivotCellNotes.Item(MyMouseRow, MyMouseCol)
 
                     If CellNote IsNot Nothing Then
 
@@ -410,7 +410,7 @@ Partial Public Class AdomdPivotTable
                     ' The note object is created now and travels in the Add item's Tag. If
                     ' none can be created, no Add item is offered, but the menu is still
                     ' shown.
-                    CellNote = CType(Me.CreatePivotCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
+                    CellNote = Me.CreatePivotCellNote(MyMouseRow, MyMouseCol)
 
                     If CellNote IsNot Nothing Then
 

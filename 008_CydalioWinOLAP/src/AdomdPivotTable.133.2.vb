@@ -81,7 +81,7 @@ Partial Public Class AdomdPivotTable
 
         objFunction = Nothing
 
-        FunctionForm = New Source.FormFunctions(CType(Me.Cube, Cube), Me.ColorSchema, Nothing, String.Empty, "", "")
+        FunctionForm = New Source.FormFunctions(Me.Cube, Me.ColorSchema, Nothing, String.Empty, "", "")
 
         Using FunctionForm
             FunctionForm.ShowDialog(Me)

@@ -19,11 +19,11 @@ Partial Public Class AdomdPivotTable
     HierarchyObjects = New OlapParser.ParserObjects
     Select Case MyPivotAxisIndex
       Case Cydalio.Olap.Data.PivotAxisIndex.ColumnAxis
-        HierarchyObjects = CType(Me.ParserBuilder.ColumnParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = Me.ParserBuilder.ColumnParser.ParserObjects.Isolate(MyHierarchy.UniqueName)
       Case Cydalio.Olap.Data.PivotAxisIndex.RowAxis
-        HierarchyObjects = CType(Me.ParserBuilder.RowParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = Me.ParserBuilder.RowParser.ParserObjects.Isolate(MyHierarchy.UniqueName)
       Case Cydalio.Olap.Data.PivotAxisIndex.FilterAxis
-        HierarchyObjects = CType(Me.ParserBuilder.FilterParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = Me.ParserBuilder.FilterParser.ParserObjects.Isolate(MyHierarchy.UniqueName)
     End Select
 
     DialogDesignHierarchy = New Source.DialogDesignHierarchy(Me, MyHierarchy, PivotData, ImageList16, ColorSchema, Me)
@@ -36,7 +36,7 @@ Partial Public Class AdomdPivotTable
           .Initialize(HierarchyObjects)
         End If
         .ShowDialog()
-        If .DialogOk Then ParserObjects = CType(.ParserObjects, OlapParser.ParserObjects)
+        If .DialogOk Then ParserObjects = .ParserObjects
       End With
     Finally
       If DialogDesignHierarchy IsNot Nothing Then DialogDesignHierarchy.Dispose()

@@ -22,7 +22,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
         Using filter As New DialogSelectFilterMembers(MyHierarchy, Me.ColorSchema, True)
             filter.MultiSelect = True
             filter.ShowDialog()
-            If filter.DialogOk = True Then selObjects = CType(filter.ParserObjects, Cydalio.OlapParser.ParserObjects)
+            If filter.DialogOk = True Then selObjects = filter.ParserObjects
         End Using
 
         If selObjects Is Nothing Then Return newFilter

@@ -22,7 +22,7 @@ Partial Public Class AdomdPivotTable
         MyParserHierarchy = Nothing
         MyAxis = PivotAxisIndex.None
 
-        MyParserHierarchy = CType(mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+        MyParserHierarchy = mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName)
         If Not MyParserHierarchy Is Nothing Then
             ' The parser flag and the layout flag are each negated on their own, so they stay
             ' in step only if they already matched.
@@ -34,7 +34,7 @@ Partial Public Class AdomdPivotTable
             Next
             MyAxis = PivotAxisIndex.Columns
         Else
-            MyParserHierarchy = CType(mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+            MyParserHierarchy = mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName)
             If Not MyParserHierarchy Is Nothing Then
                 MyParserHierarchy.VisualTotals = Not MyParserHierarchy.VisualTotals
                 For Each MyPivotHierarchy2 In Me.PivotData.PivotAxes(1).PivotHierarchies
@@ -84,7 +84,7 @@ Partial Public Class AdomdPivotTable
 
         ' The columns axis is checked first. The rows axis is only searched when the columns
         ' axis gives no parser hierarchy.
-        mParserHierarchy = CType(mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+        mParserHierarchy = mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName)
 
         If mParserHierarchy IsNot Nothing Then
             If mParserHierarchy.DisplayMode <> MyMode Then
@@ -100,7 +100,7 @@ Partial Public Class AdomdPivotTable
                 Next
             End If
         Else
-            mParserHierarchy = CType(mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+            mParserHierarchy = mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName)
         End If
 
         If mParserHierarchy IsNot Nothing Then

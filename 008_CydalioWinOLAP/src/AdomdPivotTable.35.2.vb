@@ -25,7 +25,7 @@ Partial Public Class AdomdPivotTable
                 Me.AdomdMDXResult.CancelQuery()
             End If
 
-            Me.AdomdMDXResult = New AdomdMDXResult(CType(Me.Cube, Cube))
+            Me.AdomdMDXResult = New AdomdMDXResult(Me.Cube)
             Me.AdomdMDXResult.MdxCommand = MyMdxCommand
             Me.AdomdMDXResult.Rebuild = MyRebuid
             Me.AdomdMDXResult.ExecuteInNewThread = True

@@ -41,7 +41,7 @@ Partial Public Class AdomdPivotTable
 
                     For IRow = FirstRow To Me.Rows.Count - 1
 
-                        PMeasureItem = CType(Me.GetPivotMeasure(IRow, IColumn), PivotMeasure)
+                        PMeasureItem = Me.GetPivotMeasure(IRow, IColumn)
 
                         ' Cells match by measure name with an ordinal, case-sensitive
                         ' comparison, not by object identity.
@@ -75,7 +75,7 @@ Partial Public Class AdomdPivotTable
 
                     For IRow = FirstRow To Me.Rows.Count - 1
 
-                        PMeasureItemInRow = CType(Me.GetPivotMeasure(IRow, IColumn), PivotMeasure)
+                        PMeasureItemInRow = Me.GetPivotMeasure(IRow, IColumn)
 
                         If PMeasureItemInRow IsNot Nothing AndAlso String.Equals(PMeasureItemInRow.Name, MyPivotMeasure.Name) Then
 

@@ -35,7 +35,7 @@ Partial Public Class AdomdPivotTable
         Dim MyParserFunction As ParserFunction = Nothing
         Dim FunctionsDialog As FormFunctions
 
-        FunctionsDialog = New FormFunctions(CType(Me.Cube, Cube), Me.ColorSchema, Nothing, MyFunctionName, "", "")
+        FunctionsDialog = New FormFunctions(Me.Cube, Me.ColorSchema, Nothing, MyFunctionName, "", "")
         Try
             FunctionsDialog.ShowDialog(Me)
             If FunctionsDialog.DialogOk Then

@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable
                 ' The exception joins the measure's list before DisplayExceptions runs.
                 myCell.PivotMeasure.PivotExceptions.Add(pe)
                 BeginUpdate()
-                DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
+                DisplayExceptions(myCell.PivotMeasure, pe)
                 EndUpdate()
                 ' Listeners are notified only after EndUpdate, once the grid shows the new
                 ' exception.
@@ -95,7 +95,7 @@ Partial Public Class AdomdPivotTable
                 pe.Value = myCell.Cell.Value
                 myCell.PivotMeasure.PivotExceptions.Add(pe)
                 BeginUpdate()
-                DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
+                DisplayExceptions(myCell.PivotMeasure, pe)
                 EndUpdate()
                 OnPropertyChanged(Me, PivotTableEvents.Exception_Added, myCell.PivotMeasure)
             End If

@@ -66,7 +66,7 @@ Partial Public Class AdomdPivotTable
     ''' shows is dropped. The main window's measure menus and the grid's measure of a cell read them.
     ''' </summary>
     Private Sub ExtractPivotMeasures()
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
         Dim MyMeasures As Cydalio.Olap.Data.PivotMeasures = mvarPivotData.PivotMeasures
         Dim MyShown As New List(Of String())
@@ -128,7 +128,7 @@ Partial Public Class AdomdPivotTable
     ''' as an MDX member, as the first commit's reader (.47.2) made it: the MDX Builder opens on it.
     ''' </summary>
     Private Sub ExtractPivotAxes()
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
         Dim IsNewBuilder As Boolean = mvarParserBuilder Is Nothing OrElse mvarParserBuilder.ColumnParser.ParserHierarchies.Count = 0
         If IsNewBuilder Then mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyCube)
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
     ''' explorer lists them, as the first commit's result reader (AdomdPivotTable.66, left out) did.
     ''' </summary>
     Private Sub ExtractPivotFilters()
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.FilterAxis Is Nothing OrElse MyCube Is Nothing Then Exit Sub
         mvarPivotData.PivotFilters.Clear()
         For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.FilterAxis.Positions
@@ -601,7 +601,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>The axis of the table's query that shows the member's hierarchy.</summary>
     Private Function GetTableAxisIndex(ByRef MyAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member) As Cydalio.Olap.Data.PivotAxisIndex
-        Return GetTableAxisIndex(AdomdHelper.GetParentHeirarchy(CType(Me.Cube, Cydalio.Connectors.Olap.Cube), MyAdomdMember))
+        Return GetTableAxisIndex(AdomdHelper.GetParentHeirarchy(Me.Cube, MyAdomdMember))
     End Function
 
 #Region " Distribution analysis "
@@ -1094,7 +1094,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Public Overrides Function GetIconSetMembers() As Cydalio.Connectors.Olap.Members
         Dim MyMembers As New Cydalio.Connectors.Olap.Members()
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 OrElse MyCube Is Nothing Then Return MyMembers
         Dim MyHierarchy As String = Nothing
         For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(0).Positions

@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private Sub OnShowPopupMenuForMember(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
         If MyMember Is Nothing Then Exit Sub
-        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(CType(Me.Cube, Cydalio.Connectors.Olap.Cube), MyMember)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
         If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
         Me.PopupMenu.Items.Add(Me.GetIsolateMenu(MyMember))
@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Add(New ToolStripMenuItem("Add/Remove Members...", Nothing, AddressOf OnAddRemoveMembers) With {.Tag = MyHierarchy})
         If Me.GetAxisParser(MyAxis).ParserHierarchies.Count > 1 Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Move to Filter", Nothing, AddressOf OnMoveMemberToFilter) With {.Tag = MyMember})
         If mvarParserBuilder.IsChangesAxisEnabled Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Change Axis", Nothing, AddressOf OnChangeAxis))
-        Dim MyActions As Cydalio.Connectors.Olap.Actions = CType(Me.Cube, Cydalio.Connectors.Olap.Cube).GetActions(MyMember.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.LevelMembers, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
+        Dim MyActions As Cydalio.Connectors.Olap.Actions = Me.Cube.GetActions(MyMember.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.LevelMembers, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
         If MyActions IsNot Nothing AndAlso MyActions.Count > 0 Then
             Dim MyActionsMenu As New ToolStripMenuItem("Actions...")
             For Each MyAction As Cydalio.Connectors.Olap.Action In MyActions
@@ -86,7 +86,7 @@ Partial Public Class AdomdPivotTable
         If MyMember Is Nothing OrElse MyParser Is Nothing Then Exit Sub
         Me.PopupMenu.Items.Add(Me.GetIsolateMenu(MyMember))
         Dim MyAddMenu As New ToolStripMenuItem("Add Measure")
-        For Each MyMeasure As Cydalio.Connectors.Olap.Measure In CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Measures
+        For Each MyMeasure As Cydalio.Connectors.Olap.Measure In Me.Cube.Measures
             If Not MyParser.ParserObjects.Cast(Of Cydalio.OlapParser.ParserObject).Any(Function(O) O.UniqueName = MyMeasure.UniqueName) Then MyAddMenu.DropDownItems.Add(New ToolStripMenuItem(MyMeasure.Caption, Nothing, AddressOf OnAddMeasure) With {.Tag = MyMeasure})
         Next
         If MyAddMenu.DropDownItems.Count > 0 Then
@@ -138,7 +138,7 @@ Partial Public Class AdomdPivotTable
     Private Sub OnMoveMemberToFilter(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
         If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(MyCube, MyMember)
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
         Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
@@ -276,7 +276,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private Sub IsolateMembersMore()
         If mvarParserBuilder Is Nothing Then Exit Sub
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = Me.Cube
         Using MyDialog As New Cydalio.Win.OLAP.Source.DialogIsolateMembersMore(Me.ColorSchema, Me.ImageList16)
             For Each MyParser As Cydalio.OlapParser.Parser In {mvarParserBuilder.RowParser, mvarParserBuilder.ColumnParser, mvarParserBuilder.FilterParser}
                 For Each MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy In MyParser.ParserHierarchies
@@ -345,7 +345,7 @@ Partial Public Class AdomdPivotTable
             Dim IsDrilled As Boolean = If(MyWholeSet, MyShown.LevelName = MyMember.LevelName, MyShown.UniqueName = MyMember.UniqueName)
             If Not IsDrilled AndAlso MyFunction IsNot Nothing Then Continue For
             If MyKeepMember OrElse Not IsDrilled Then MyMembers.Add(MyShown.UniqueName)
-            If IsDrilled Then MyMembers.AddRange(Me.GetDescendants(CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyShown.UniqueName), MyLevel))
+            If IsDrilled Then MyMembers.AddRange(Me.GetDescendants(Me.Cube.MemberFromUniqueName(MyShown.UniqueName), MyLevel))
         Next
         Me.SetAxisMembers(MyHierarchy, MyAxis, MyMembers, MyFunction)
     End Sub
@@ -354,7 +354,7 @@ Partial Public Class AdomdPivotTable
     Private Function GetDescendants(ByVal MyMember As Cydalio.Connectors.Olap.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level) As List(Of String)
         Dim MyResult As New List(Of String)
         If MyMember Is Nothing Then Return MyResult
-        For Each MyChild As Cydalio.Connectors.Olap.Member In CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Members(MyMember)
+        For Each MyChild As Cydalio.Connectors.Olap.Member In Me.Cube.Members(MyMember)
             If MyLevel Is Nothing OrElse MyChild.LevelDepth >= MyLevel.Depth Then MyResult.Add(MyChild.UniqueName) Else MyResult.AddRange(Me.GetDescendants(MyChild, MyLevel))
         Next
         Return MyResult
@@ -383,7 +383,7 @@ Partial Public Class AdomdPivotTable
     Private Sub SetAxisMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyUniqueNames As IEnumerable(Of String), Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
         Dim MyObjects As New Cydalio.OlapParser.ParserObjects
         For Each MyUniqueName As String In MyUniqueNames.Distinct()
-            Dim MyMember As Object = If(CObj(CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Measures(MyUniqueName)), CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyUniqueName))
+            Dim MyMember As Object = If(CObj(Me.Cube.Measures(MyUniqueName)), Me.Cube.MemberFromUniqueName(MyUniqueName))
             If MyMember IsNot Nothing Then MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
         Next
         Me.SetAxisObjects(MyHierarchy, MyAxis, MyObjects, MyFunction)

@@ -12,7 +12,7 @@ Partial Public Class AdomdRankTrendTable
         mvarIsDisplayAvailable = False
         If Me.RSData Is Nothing Then Exit Sub
         Try
-            MDX = DirectCast(Me.RSData.DistributionMdx, String)
+            MDX = Me.RSData.DistributionMdx
             If String.IsNullOrEmpty(MDX) Then Exit Sub
             ' Only one result object is held; the previous one is disposed before it is
             ' replaced.

@@ -78,7 +78,7 @@ Partial Public Class AdomdPivotTable
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
                         ' The measure's Parent must be a Hierarchy, or DirectCast throws
                         ' InvalidCastException.
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -171,7 +171,7 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -251,7 +251,7 @@ Partial Public Class AdomdPivotTable
                         ColMembers.Add(New Cydalio.OlapParser.ParserObject(MyDataObject))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                         ColMembers.Add(New Cydalio.OlapParser.ParserObject(MyDataObject))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -347,7 +347,7 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
