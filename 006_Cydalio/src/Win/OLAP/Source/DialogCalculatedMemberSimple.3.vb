@@ -136,8 +136,7 @@ Partial Public Class DialogCalculatedMemberSimple
                     boCheck = NUDSolveOrder.Value > 0
 
                     If boCheck Then
-                        Dim iSortNumber As Integer = CInt(NUDSolveOrder.Value)
-                        mvarCalculatedMember.SolveOrder = iSortNumber.ToString()
+                        mvarCalculatedMember.SolveOrder = CInt(NUDSolveOrder.Value).ToString()
                     Else
                         mvarCalculatedMember.SolveOrder = String.Empty
                     End If
