@@ -24,8 +24,7 @@ Inherits PivotTable
 
             Try
                 'Goto end of list
-                Dim intPosition As Integer = PivotHistories.Count - 1
-                Dim h As PivotHistory = PivotHistories(intPosition)
+                Dim h As PivotHistory = PivotHistories(PivotHistories.Count - 1)
                 If h Is Nothing Then
                     '---------------------------------------------------------
                     'Something has gone wrong 

@@ -27,8 +27,7 @@ Partial Public Class AdomdPivotTable
 
 
             ' Attach data for pivot graph
-            Dim MyPivotGraph3DData As PivotGraph3DData = GetPivotGraphData3D(MyPivotMeasure)
-            MyAdomdPivotGraph3D.PivotGraph3DData = MyPivotGraph3DData
+            MyAdomdPivotGraph3D.PivotGraph3DData = GetPivotGraphData3D(MyPivotMeasure)
 
             ' The graph is only added after its data is attached, so a failure earlier leaves
             ' PivotGraph3Ds unchanged. Once added, DisplayPivotGraph3D refreshes it with the other

@@ -204,8 +204,7 @@ Partial Public Class AdomdRankTrendTable
     ''' deviation of its ranks, [Measures].[Rank Stability]) from the rank data's statistics query over the periods.
     ''' </summary>
     Private Sub ReadRankStatistics(ByVal MyPeriodCount As Integer)
-        Dim MyCube As Cube = Me.Cube
-        Dim MyResult As New AdomdMDXResult(MyCube)
+        Dim MyResult As New AdomdMDXResult(Me.Cube)
         MyResult.MdxCommand = Me.RSData.StatisticsMdx(MyPeriodCount)
         MyResult.ExecuteInNewThread = False
         MyResult.ExecuteQuery()
