@@ -31,7 +31,7 @@ Namespace BIAnalysis.Segmentation
 
             myGroup = New Cydalio.Solutions.ReportGroupType("Group 1")
 
-            myPanelType = New Cydalio.Solutions.ReportPanelType(Me.QueryType, Me, "PowerPanel 1", 5)
+            myPanelType = New Cydalio.Solutions.ReportPanelType(Me.QueryType, Me, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Segmentation)
             myGroup.ReportPanelTypes.Add(myPanelType)
 
             mySheetType.ReportGroupTypes.Add(myGroup)

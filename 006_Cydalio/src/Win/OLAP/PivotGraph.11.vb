@@ -93,7 +93,7 @@ Partial Public MustInherit Class PivotGraph
         mvarType = New ReportSheetTypes
         mvarSheetType = New ReportSheetType("Sheet 1", MySolution)
         mvarSheetType.Direction = myDirection
-        mvarSheetType.Type = CType(1, ReportSheetTypeEnum)
+        mvarSheetType.Type = ReportSheetTypeEnum.DashBoard
         mvarGroupType0 = New ReportGroupType("Group 1")
         mvarPanelType0 = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 1", CType(0, QueryUsageMode))
         ' The interface is looked up by its full name on the owner's runtime type. If the owner

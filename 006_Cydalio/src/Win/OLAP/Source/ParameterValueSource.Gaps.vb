@@ -55,8 +55,8 @@ Namespace Win.OLAP.Source
             List.Clear()
             For MyRow As Integer = C1FlexSubstitutionList.Rows.Fixed To C1FlexSubstitutionList.Rows.Count - 1
                 Dim MyItem As New PivotParameterSubstitutionItem
-                MyItem.DisplayName = Trim(CStr(C1FlexSubstitutionList(MyRow, 1)))
-                MyItem.KeyName = Trim(CStr(C1FlexSubstitutionList(MyRow, 2)))
+                MyItem.DisplayName = Trim(CStr(C1FlexSubstitutionList(MyRow, FIELD_DISPLAY)))
+                MyItem.KeyName = Trim(CStr(C1FlexSubstitutionList(MyRow, FIELD_KEY)))
                 If MyItem.IsValid Then List.Add(MyItem)
             Next
             Return List
