@@ -1,4 +1,4 @@
-' SolutionClient: members its callers use and no file of the first commit holds (issue 25).
+' SolutionClient: members its callers use and no file of the first commit holds.
 
 Partial Public Class SolutionClient
 
