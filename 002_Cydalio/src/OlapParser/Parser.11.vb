@@ -25,7 +25,7 @@ Partial Public Class Parser
         Dim HierarchyExists As Boolean
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
+            MyCompoundHierarchy = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
@@ -36,7 +36,7 @@ Partial Public Class Parser
                         HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.UniqueName) Is Nothing)
                         If HierarchyExists Then
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                Me.ParserHierarchies.Item(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction.Clone())
                             Next
                         End If
                     End If
@@ -66,7 +66,7 @@ Partial Public Class Parser
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The snapshot is taken before Reset and the rebuild so that the previous functions
             ' can be copied back afterwards. If there were no hierarchies, it stays Nothing.
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
+            MyCompoundHierarchy = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Clear()
@@ -94,7 +94,7 @@ Partial Public Class Parser
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
                                 ' Each function is cloned, so the rebuilt hierarchy does not hold
                                 ' the same function objects as the snapshot.
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                Me.ParserHierarchies.Item(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction.Clone())
                             Next
                         End If
 
@@ -116,7 +116,7 @@ Partial Public Class Parser
         Dim MyCompoundHierarchy As Cydalio.OlapParser.ParserHierarchies = Nothing
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
+            MyCompoundHierarchy = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Clear()
@@ -137,7 +137,7 @@ Partial Public Class Parser
                         HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.UniqueName) Is Nothing)
                         If HierarchyExists Then
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                Me.ParserHierarchies.Item(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction.Clone())
                             Next
                         End If
                     End If
@@ -170,7 +170,7 @@ Partial Public Class Parser
 
             If Not mvarParserObjects.Item(MyParserObjectIndex).ParserHierarchy Is Nothing Then
 
-                MyParserHierarchy = DirectCast(mvarParserHierarchies.Item(mvarParserObjects.Item(MyParserObjectIndex).ParserHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
+                MyParserHierarchy = mvarParserHierarchies.Item(mvarParserObjects.Item(MyParserObjectIndex).ParserHierarchy.UniqueName)
 
                 ' A parser object whose hierarchy key is not in mvarParserHierarchies gives
                 ' Nothing here and is skipped.
@@ -199,7 +199,7 @@ Partial Public Class Parser
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The snapshot is taken after the insert, so it reflects the hierarchies from before
             ' the new object is built in.
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
+            MyCompoundHierarchy = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Clear()
@@ -222,7 +222,7 @@ Partial Public Class Parser
                         If MyHierarchyExists Then
 
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyClonedHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyClonedHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                Me.ParserHierarchies.Item(MyClonedHierarchy.UniqueName).ParserFunctions.Add(MyFunction.Clone())
                             Next
 
                         End If

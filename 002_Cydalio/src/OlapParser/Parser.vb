@@ -66,7 +66,7 @@ Partial Public Class Parser
         End If
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The hierarchy clone keeps the source's UseNullable setting.
-            myParser.mvarParserHierarchies = CType(Me.ParserHierarchies, ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
+            myParser.mvarParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
         ' When the source has no functions, the copy's field stays Nothing until ParserFunctions
         ' is first read.

@@ -344,7 +344,7 @@ Partial Public Class ParserFunction
                         ' On a RaggedBalanced hierarchy the member's own level is looked up by its
                         ' unique name. Contains is a plain substring test against the pivot
                         ' level's unique name.
-                        MemberLevel = CType(MemberLevel.Cube.GetRaggedLevelfromMemberUniqueName(ParentMember.UniqueName), Level)
+                        MemberLevel = MemberLevel.Cube.GetRaggedLevelfromMemberUniqueName(ParentMember.UniqueName)
                         If Not MemberLevel Is Nothing AndAlso MemberLevel.UniqueName.Contains(LevelName) Then
                             IsRagged = False
                         End If

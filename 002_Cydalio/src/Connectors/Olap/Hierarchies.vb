@@ -196,7 +196,7 @@ Public Class Hierarchies
         ' list order, and Add's name check keeps each one from being added twice.
         For i = values.GetLowerBound(0) To values.GetUpperBound(0)
             For Each oHierarchy In Me
-                If CType(oHierarchy.Ordinal, Integer).Equals(values(i)) Then
+                If oHierarchy.Ordinal.Equals(values(i)) Then
                     oHierarchies.Add(oHierarchy)
                 End If
             Next oHierarchy

@@ -41,7 +41,7 @@ Namespace Olap.Data
                 objAxis.mvarAxisClause = .mvarAxisClause
                 objAxis.mvarAxisDimensionPropertiesClause = .mvarAxisDimensionPropertiesClause
                 objAxis.mvarDimensionPropertiesString = .mvarDimensionPropertiesString
-                objAxis.mvarPivotHierarchies = CType(.PivotHierarchies.Clone, PivotHierarchies)
+                objAxis.mvarPivotHierarchies = .PivotHierarchies.Clone
                 objAxis.mvarAxisWithProperties = .mvarAxisWithProperties
                 objAxis.mvarAxisWithMeasures = .mvarAxisWithMeasures
             End With

@@ -26,7 +26,7 @@ Public Class PivotHierarchy
         ' assignment still reaches the returned object.
         Clone = ph
         'clone PivotLevels
-        If mvarPivotLevels IsNot Nothing Then ph.mvarPivotLevels = CType(mvarPivotLevels.Clone, PivotLevels)
+        If mvarPivotLevels IsNot Nothing Then ph.mvarPivotLevels = mvarPivotLevels.Clone
     End Function
     Public Property DisplayMode() As PivotDisplayMode
         Get

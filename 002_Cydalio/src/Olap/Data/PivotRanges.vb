@@ -1314,7 +1314,7 @@ Namespace Olap.Data
 
                                 ' Ranges after the removed row move up only when MyAdjust is True.
                                 ' With MyIndex 3, a range at rows 5..6 becomes 4..5.
-                                Dim myc As PivotRange = CType(myr.Clone, PivotRange)
+                                Dim myc As PivotRange = myr.Clone
                                 exrow = (myc.RowFrom > MyIndex AndAlso MyAdjust)
                                 If exrow Then
 
@@ -1342,7 +1342,7 @@ Namespace Olap.Data
 
                                 ' With MyAdjust True and MyIndex 2, a range at columns 4..5
                                 ' becomes 3..4.
-                                Dim myc As PivotRange = CType(myr.Clone, PivotRange)
+                                Dim myc As PivotRange = myr.Clone
                                 exrow = (myc.ColumnFrom > MyIndex AndAlso MyAdjust)
                                 If exrow Then
 
