@@ -61,7 +61,7 @@ Partial Public Class SolutionClient
                 ' them, so the stored element count and order match the input list.
                 Dim myPivotStyle As XmlElement = mvarDocument.CreateElement(GetType(Olap.Data.PivotStyle).Name)
                 If myPivotStyle IsNot Nothing Then
-                    myPivotStyle.AppendChild(mvarDocument.CreateElement("Name")).InnerText = CStr(PivotStyle.Name)
+                    myPivotStyle.AppendChild(mvarDocument.CreateElement("Name")).InnerText = PivotStyle.Name
                     myPivotStyle.AppendChild(mvarDocument.CreateElement("Value")).InnerText = CStr(PivotStyle.Value)
                     myPivotStylesNode.AppendChild(myPivotStyle)
                 End If

@@ -249,9 +249,9 @@ Partial Public Class SolutionFile
 
                 For Each myNode As XmlNode In myRoot.ChildNodes
                     Select Case myNode.Name
-                        Case "Name" : Dim myName As String = CStr(XMLHelper.ParseCDataSection(myRoot, "Name"))
-                        Case "Description" : Dim myDescription As String = CStr(XMLHelper.ParseCDataSection(myRoot, "Description"))
-                        Case "Comments" : mvarComments = CStr(XMLHelper.ParseCDataSection(myRoot, "Comments"))
+                        Case "Name" : Dim myName As String = XMLHelper.ParseCDataSection(myRoot, "Name")
+                        Case "Description" : Dim myDescription As String = XMLHelper.ParseCDataSection(myRoot, "Description")
+                        Case "Comments" : mvarComments = XMLHelper.ParseCDataSection(myRoot, "Comments")
                         ' A value that cannot be converted to Boolean falls back to False instead
                         ' of failing the load.
                         Case "AllowCascading"
@@ -334,7 +334,7 @@ Partial Public Class SolutionFile
 
     Public ReadOnly Property SolutionClient() As SolutionClient
         Get
-            Return CType(Me.SolutionFolder.Solution.SolutionClient, SolutionClient)
+            Return Me.SolutionFolder.Solution.SolutionClient
         End Get
     End Property
 
