@@ -15,7 +15,7 @@ Partial Public MustInherit Class CVReportSheet
                     Dim Viewer As SmartPanelViewer = CType(Me.MainPanel.SmartPanelGroups(0), SmartPanelViewer)
                     HasItems = Viewer.SmartPanels IsNot Nothing AndAlso Viewer.SmartPanels.Count > 0
                     If HasItems Then
-                        Return CType(Viewer.SmartPanels(0), SmartPanel)
+                        Return Viewer.SmartPanels(0)
                     End If
                 End If
             End If

@@ -225,7 +225,7 @@ Partial Public MustInherit Class CVReportSheet
             ' Make the last one take the rest of the space
             '---------------------------------------
             If i > 0 AndAlso i < 100 Then
-                iLastPanel = CType(MyViewer.SmartPanels(MyViewer.SmartPanels.Count - 1), SmartPanel)
+                iLastPanel = MyViewer.SmartPanels(MyViewer.SmartPanels.Count - 1)
                 iLastPanel.PanelPercent = iLastPanel.PanelPercent + i
             End If
         End If
