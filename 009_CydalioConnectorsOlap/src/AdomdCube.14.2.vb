@@ -78,7 +78,7 @@ End Property
 
                                     ' IsDefault is added only on a match. On other members the
                                     ' property is absent rather than False.
-                                    If String.Equals(MyInnerMember.UniqueName, CStr(MyLevel.Hierarchy.DefaultMember)) Then
+                                    If String.Equals(MyInnerMember.UniqueName, MyLevel.Hierarchy.DefaultMember) Then
                                         MyInnerMember.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
 
@@ -173,7 +173,7 @@ End Property
 
                                     aCategory.CustomMemberProperties.Add("ChildCount", GetType(Long), MyAdomdMember.ChildCount)
 
-                                    If String.Equals(aCategory.UniqueName, CStr(MyLevel.Hierarchy.DefaultMember)) Then
+                                    If String.Equals(aCategory.UniqueName, MyLevel.Hierarchy.DefaultMember) Then
                                         aCategory.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
 

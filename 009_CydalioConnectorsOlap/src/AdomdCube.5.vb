@@ -138,7 +138,7 @@ Partial Public Class AdomdCube
                     MyLevel.ServerMeasureGroups.Add(NewMeasureGroup)
 
                     If Not MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                        CType(MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup). _
+                        MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName). _
                             AddMeasureToMeasureGroup(NewMeasure)
                     End If
 
@@ -151,7 +151,7 @@ Partial Public Class AdomdCube
                         NewMeasureDisplayFolder.UniqueName = NewMeasureGroup.UniqueName & ".[" & NewMeasureDisplayFolder.Name & "]"
 
                         If Not MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                            CType(MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup).MeasureDisplayFolders. _
+                            MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName).MeasureDisplayFolders. _
                                 Add(NewMeasureDisplayFolder)
                         End If
 

@@ -161,7 +161,7 @@ Partial Public Class AdomdCube
         MyLevelType.Caption = myAdomdLevel.Caption
 
         ' Depth is the server LevelNumber, so the top level gives 0 and its child gives 1.
-        MyLevelType.OlapProperties.SetProperty("Depth", GetType(Integer), CType(myAdomdLevel.LevelNumber, Int32))
+        MyLevelType.OlapProperties.SetProperty("Depth", GetType(Integer), myAdomdLevel.LevelNumber)
         MyLevelType.OlapProperties.SetProperty("LevelType", GetType(Integer), CType(myAdomdLevel.LevelType, Int32))
         MyLevelType.OlapProperties.SetProperty("MemberCount", GetType(Integer), myAdomdLevel.MemberCount)
         ' SubType holds the same LevelType value as the entry above.
