@@ -29,7 +29,7 @@ Partial Public Class FormSQLConnection
 
         ' CType throws InvalidCastException if Client is set but is not a DataSourceClient. A
         ' Nothing MyDataSource fails here, before any field is stored.
-        Me.mvarDataSourceClient = CType(MyDataSource.DataSourceClient, DataSourceClient)
+        Me.mvarDataSourceClient = MyDataSource.DataSourceClient
         Me.mvarDataSource = MyDataSource
 
         Me.txtDSName.Text = MyDataSource.DisplayName
