@@ -217,7 +217,7 @@ Public Class Helper
         End If
         DeviceName = DeviceName.ToUpper()
         udtShareType = ShareTypeEnum.ShareDisk
-        If NetShareCheck(ServerName, DeviceName, udtShareType) = 0 Then
+        If NetShareCheck(ServerName, DeviceName, udtShareType) = NERR_SUCCESS Then
             IsSharedDevice = udtShareType
         Else
             IsSharedDevice = ShareTypeEnum.ShareNone
