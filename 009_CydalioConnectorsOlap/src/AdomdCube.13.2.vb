@@ -54,7 +54,7 @@ Partial Public Class AdomdCube
                 If Not MyStartMember.ServerMember Is Nothing Then
                     VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
-                    VevAdomdParentMember = CType(AdomdMemberFromUniqueName(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                    VevAdomdParentMember = AdomdMemberFromUniqueName(MyStartMember.UniqueName)
                 End If
 
                 If VevAdomdParentMember Is Nothing Then
@@ -124,7 +124,7 @@ Partial Public Class AdomdCube
                 If Not MyStartMember.ServerMember Is Nothing Then
                     VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
-                    VevAdomdParentMember = CType(AdomdMemberFromUniqueName(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                    VevAdomdParentMember = AdomdMemberFromUniqueName(MyStartMember.UniqueName)
                 End If
 
                 If VevAdomdParentMember Is Nothing Then
@@ -272,7 +272,7 @@ Partial Public Class AdomdCube
 
                             Catch ex As Exception
                                 Dim VevException As Exception = ex
-                                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName)
                                 If Not VevParentMember Is Nothing Then
                                     VevAdomdMembers = VevParentMember.GetChildren(0, MyTotalMembers, VevStrPropertyNames, VevMemberFilters)
                                 End If
@@ -295,7 +295,7 @@ Partial Public Class AdomdCube
 
             Catch ex As Exception
                 Dim VevException As Exception = ex
-                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName)
                 If Not VevParentMember Is Nothing Then
                     VevAdomdMembers = VevParentMember.GetChildren(0, MyTotalMembers, VevMemberFilters)
                 End If
