@@ -357,7 +357,7 @@ Namespace Math.Statistics
 
             Result = 0.0#
             For Ctr = LBound(mvarValuesY) To UBound(mvarValuesY)
-                Result = Result + CDbl(mvarValuesY(Ctr) ^ Index)
+                Result = Result + mvarValuesY(Ctr) ^ Index
             Next Ctr
 
             Return Result
