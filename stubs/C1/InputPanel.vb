@@ -630,8 +630,7 @@ Namespace C1.Win.C1InputPanel
         Private Sub FillMenu()
             mMenu.Items.Clear()
             For Each it In Items
-                Dim item = it
-                mMenu.Items.Add(it.Text, Nothing, Sub(s, e) If TypeOf item Is InputOption Then DirectCast(item, InputOption).RaiseClick())
+                mMenu.Items.Add(it.Text, Nothing, Sub(s, e) If TypeOf it Is InputOption Then DirectCast(it, InputOption).RaiseClick())
             Next
         End Sub
         Protected Overrides Sub OnClick(e As EventArgs)
