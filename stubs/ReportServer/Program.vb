@@ -46,12 +46,12 @@ Module Program
             Dim names As New XmlNamespaceManager(request.NameTable)
             names.AddNamespace("s", SoapNs)
             names.AddNamespace("rs", Ns)
-            Dim call1 As XmlElement = CType(request.SelectSingleNode("/s:Envelope/s:Body/*", names), XmlElement)
+            Dim method As XmlElement = CType(request.SelectSingleNode("/s:Envelope/s:Body/*", names), XmlElement)
             Dim batch As XmlNode = request.SelectSingleNode("/s:Envelope/s:Header/rs:BatchHeader/rs:BatchID", names)
-            Console.WriteLine(DateTime.Now.ToString("s") & " " & call1.LocalName)
-            body = "<" & call1.LocalName & "Response xmlns=""" & Ns & """>" &
-                [Call](call1, If(batch Is Nothing, Nothing, batch.InnerText)) &
-                "</" & call1.LocalName & "Response>"
+            Console.WriteLine(DateTime.Now.ToString("s") & " " & method.LocalName)
+            body = "<" & method.LocalName & "Response xmlns=""" & Ns & """>" &
+                [Call](method, If(batch Is Nothing, Nothing, batch.InnerText)) &
+                "</" & method.LocalName & "Response>"
         Catch ex As Exception
             status = 500
             Console.WriteLine(DateTime.Now.ToString("s") & " fault: " & ex.Message)
@@ -205,9 +205,9 @@ Module Program
     End Function
 
     Private Function LocalFile(item As String, extension As String) As String
-        Dim file1 As String = LocalPath(item) & extension
-        If Not File.Exists(file1) Then Throw New IOException("The item '" & item & "' cannot be found.")
-        Return file1
+        Dim fileName As String = LocalPath(item) & extension
+        If Not File.Exists(fileName) Then Throw New IOException("The item '" & item & "' cannot be found.")
+        Return fileName
     End Function
 
     Private Function Exists(item As String) As Boolean
