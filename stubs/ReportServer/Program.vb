@@ -39,7 +39,7 @@ Module Program
 
     Private Sub Answer(context As HttpListenerContext)
         Dim request As New XmlDocument()
-        Dim status As Integer = 200
+        Dim status As Integer = HttpStatusCode.OK
         Dim body As String
         Try
             request.Load(context.Request.InputStream)
@@ -53,7 +53,7 @@ Module Program
                 [Call](method, If(batch Is Nothing, Nothing, batch.InnerText)) &
                 "</" & method.LocalName & "Response>"
         Catch ex As Exception
-            status = 500
+            status = HttpStatusCode.InternalServerError
             Console.WriteLine(DateTime.Now.ToString("s") & " fault: " & ex.Message)
             body = "<soap:Fault><faultcode>soap:Client</faultcode><faultstring>" & Escape(ex.Message) &
                 "</faultstring><detail /></soap:Fault>"
