@@ -170,7 +170,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Dim start = Pos
             ' The cube, WITH's definitions and the slicer come first: the axes' names resolve in the
             ' cube, their values (TopCount, NON EMPTY...) are taken under the slicer.
-            Dim from = FindCube()
+            FindCube()
             If definitions >= 0 Then
                 Pos = definitions
                 Define()
