@@ -153,7 +153,7 @@ Public Class ApplicationMenuTests
         End Try
     End Sub
 
-    ''' <summary>Issue 54: the File menu closes after a click on a language of its Help menu, on a click outside it and on Escape.</summary>
+    ''' <summary>The File menu closes after a click on a language of its Help menu, on a click outside it and on Escape.</summary>
     <Fact>
     Public Sub TheFileMenuClosesAfterALanguageAClickOutsideItAndEscape()
         Dim MyWindow As PowerPanels = NewWindow()

@@ -41,7 +41,7 @@ Public Class ChartRedrawTests
         Assert.True(MyRedraws > 0)
     End Sub
 
-    ''' <summary>Issue 64 item 3: the Axes list's None hides the graph's horizontal axis and draws the graph again at once.</summary>
+    ''' <summary>The Axes list's None hides the graph's horizontal axis and draws the graph again at once.</summary>
     <Fact>
     Public Sub TheAxesNoneToggleDrawsTheGraphAgain()
         Dim MySource As DataSource = SampleSource()

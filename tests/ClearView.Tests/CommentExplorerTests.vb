@@ -113,7 +113,7 @@ Public Class CommentExplorerTests
     End Sub
 
     ''' <summary>
-    ''' Issue 66: once Pivot Graph 3D has charted a measure, a real right-click on a cell and on Add Cell note... still open
+    ''' Once Pivot Graph 3D has charted a measure, a real right-click on a cell and on Add Cell note... still open
     ''' the note dialog and keep its note (the graph had left the sheet's current event, which the window's pivot tables wait
     ''' for, at SmartPanelExecuted).
     ''' </summary>

@@ -47,7 +47,7 @@ Public Class DashboardTests
 
     ''' <summary>
     ''' A real right-click on a panel header opens its menu alone (the window's own menu, which held the header's items,
-    ''' opened over it and took their rows, issue 55); a real click on Insert opens the data reports, Web Page... inserts a page;
+    ''' opened over it and took their rows); a real click on Insert opens the data reports, Web Page... inserts a page;
     ''' the same in the New Window.
     ''' </summary>
     <Fact>
@@ -89,7 +89,7 @@ Public Class DashboardTests
     ''' <summary>
     ''' The headers' menus, opened by real right-clicks one after another, each draw their rows, in the window and in its
     ''' New Window (items moved from the menu shown first were still drawn there, so the next headers' menus showed blank
-    ''' rows, issue 60).
+    ''' rows).
     ''' </summary>
     <Fact>
     Public Sub EveryPanelHeadersMenuDrawsItsRows()
@@ -195,7 +195,7 @@ Public Class DashboardTests
     End Sub
 
     ''' <summary>
-    ''' Issue 66: a web page panel's Copy Panel and another panel's Paste Panel, clicked in their header menus, give that
+    ''' A web page panel's Copy Panel and another panel's Paste Panel, clicked in their header menus, give that
     ''' panel a web page of the same address (Mono's browser has no engine and leaves Url empty, so nothing was copied).
     ''' </summary>
     <Fact>

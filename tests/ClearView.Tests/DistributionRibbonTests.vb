@@ -170,7 +170,7 @@ Public Class DistributionRibbonTests
         Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
-    ''' <summary>Issue 44: a left click on the explorer's Graph tab shows the graph page alone, as the selected page.</summary>
+    ''' <summary>A left click on the explorer's Graph tab shows the graph page alone, as the selected page.</summary>
     <Fact>
     Public Sub ALeftClickOnTheExplorersGraphTabShowsTheGraphPageAlone()
         Me.RunAndOpenTheRangeData()
@@ -187,7 +187,7 @@ Public Class DistributionRibbonTests
     End Sub
 
     ''' <summary>
-    ''' Issue 44: the explorer's graph charts one series, the ranges' current counts, however often it is shown again; a Low
+    ''' The explorer's graph charts one series, the ranges' current counts, however often it is shown again; a Low
     ''' Area segment count changed while it is open lists the new ranges' cells in Range data and charts their counts.
     ''' </summary>
     <Fact>
@@ -213,7 +213,7 @@ Public Class DistributionRibbonTests
         Assert.Equal(MyAnalysis.Ranges.Select(Function(g) CDbl(g.Cells.Count)).ToArray(), Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
-    ''' <summary>Issue 51: Run with the explorer's Range Data open lists the run's cells there and charts their counts, with no click on Range Data again.</summary>
+    ''' <summary>Run with the explorer's Range Data open lists the run's cells there and charts their counts, with no click on Range Data again.</summary>
     <Fact>
     Public Sub RunShowsItsCellsInTheOpenExplorer()
         Me.ExecuteMonthlyQuantities()

@@ -167,7 +167,7 @@ Public Class GraphRibbonTests
 
     ''' <summary>
     ''' The face of Pivot Graph 2D, on a pivot of two measures, asks which measures to chart: Cancel adds no panel; the two
-    ''' ticked and accepted are charted in one graph, in a new panel (issue 55).
+    ''' ticked and accepted are charted in one graph, in a new panel.
     ''' </summary>
     <Fact>
     Public Sub ThePivotGraph2DFaceChartsTheMeasuresTickedInItsDialog()
@@ -218,7 +218,7 @@ Public Class GraphRibbonTests
         Return CType(GetType(RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
     End Function
 
-    ''' <summary>Issue 59: a real click on a toggle of a list opened from another list presses it and closes both lists.</summary>
+    ''' <summary>A real click on a toggle of a list opened from another list presses it and closes both lists.</summary>
     <Fact>
     Public Sub AClickOnAGridlinesToggleClosesItsListAndTheListItOpenedFrom()
         Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
@@ -229,7 +229,7 @@ Public Class GraphRibbonTests
         Assert.False(MyLists(1).DropDown.Visible)
     End Sub
 
-    ''' <summary>Issue 69: a real click on Primary Horizontal Axis > Major GridLines draws the chart's grid at its categories.</summary>
+    ''' <summary>A real click on Primary Horizontal Axis > Major GridLines draws the chart's grid at its categories.</summary>
     <Fact>
     Public Sub TheHorizontalAxisMajorGridlinesAreDrawnOnTheChart()
         Dim MySource As DataSource = SampleSource()
@@ -245,7 +245,7 @@ Public Class GraphRibbonTests
         Assert.Contains(True, Enumerable.Range(0, MyAfter.Width).SelectMany(Function(x) Enumerable.Range(0, MyAfter.Height).Select(Function(y) MyAfter.GetPixel(x, y) <> MyBefore.GetPixel(x, y))))
     End Sub
 
-    ''' <summary>Issue 59: a real click outside a list opened from another list closes both lists.</summary>
+    ''' <summary>A real click outside a list opened from another list closes both lists.</summary>
     <Fact>
     Public Sub AClickOutsideTheGridlinesListsClosesBoth()
         Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
@@ -254,7 +254,7 @@ Public Class GraphRibbonTests
         Assert.False(MyLists(1).DropDown.Visible)
     End Sub
 
-    ''' <summary>Issue 59: the toggles of a list stand one under the other and the list on the screen.</summary>
+    ''' <summary>The toggles of a list stand one under the other and the list on the screen.</summary>
     <Fact>
     Public Sub TheGridlinesTogglesStandOneUnderAnotherInTheirList()
         Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
@@ -266,7 +266,7 @@ Public Class GraphRibbonTests
         MyLists(0).HideDropDown()
     End Sub
 
-    ''' <summary>Issue 64: the caption-less toggles of Axes > Primary Horizontal Axis (a tool tip each) stand as tall as a line of text.</summary>
+    ''' <summary>The caption-less toggles of Axes > Primary Horizontal Axis (a tool tip each) stand as tall as a line of text.</summary>
     <Fact>
     Public Sub TheAxisTogglesWithoutCaptionStandTallEnoughToPress()
         Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines("RMGraphAxes", "RMAxisX")
@@ -276,7 +276,7 @@ Public Class GraphRibbonTests
         MyLists(0).HideDropDown()
     End Sub
 
-    ''' <summary>Issue 69: a scale toggle of Axes > Primary Vertical Axis leaves the value labels on the side chosen there (real clicks).</summary>
+    ''' <summary>A scale toggle of Axes > Primary Vertical Axis leaves the value labels on the side chosen there (real clicks).</summary>
     <Fact>
     Public Sub AScaleToggleKeepsTheValueLabelsOnTheSideChosen()
         RibbonItem(Of RibbonSplitButton)(GroupItems(ExecuteSampleReport()), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
@@ -289,7 +289,7 @@ Public Class GraphRibbonTests
         Assert.Equal(C1.Win.C1Chart.CompassEnum.East, mvarWindow.PivotGraph.ChartArea.AxisY.Compass)
     End Sub
 
-    ''' <summary>Issue 64: the Gridlines list at the screen's right edge opens Primary Horizontal Axis on its left, on the screen, not over it.</summary>
+    ''' <summary>The Gridlines list at the screen's right edge opens Primary Horizontal Axis on its left, on the screen, not over it.</summary>
     <Fact>
     Public Sub AListWithNoRoomRightOfItsListOpensOnItsLeft()
         mvarWindow.Bounds = Screen.PrimaryScreen.Bounds

@@ -66,7 +66,7 @@ Public Class MdxEditorTests
     End Sub
 
     ''' <summary>
-    ''' Home > MDX Builder on the typed report opens on its layout (issue 70 item 2: its lists were empty): the rows hold
+    ''' Home > MDX Builder on the typed report opens on its layout (its lists were empty): the rows hold
     ''' the countries' set, the columns the measures'; Year added to the rows by the browser's menu, Accept runs the design.
     ''' </summary>
     <Fact>

@@ -91,7 +91,7 @@ Public Class PivotExploreTests
     End Sub
 
     ''' <summary>
-    ''' A real double-click on the report the explorer selected at Save opens it and begins no rename (issue 66: Mono began
+    ''' A real double-click on the report the explorer selected at Save opens it and begins no rename (Mono began
     ''' the rename at its first press, and the second fell into the edit box); a single click on it then begins one.
     ''' </summary>
     <Fact>
@@ -167,7 +167,7 @@ Public Class PivotExploreTests
         DashboardTests.MouseClick(MyItem.DropDown, MyItem.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = MySubText).Bounds, 1)
     End Sub
 
-    ''' <summary>The measure header's menu shows Sales Amount alone (Only in Column) and opens again to add Quantity back (issue 60).</summary>
+    ''' <summary>The measure header's menu shows Sales Amount alone (Only in Column) and opens again to add Quantity back.</summary>
     <Fact>
     Public Sub TheMeasureMenuIsolatesAMeasureAndOpensAgainToAddOne()
         Try
@@ -181,7 +181,7 @@ Public Class PivotExploreTests
         End Try
     End Sub
 
-    ''' <summary>Issue 65: Manage in Column's Accept with Quantity cleared shows Sales Amount alone, and the measure header's menu opens again to add Quantity.</summary>
+    ''' <summary>Manage in Column's Accept with Quantity cleared shows Sales Amount alone, and the measure header's menu opens again to add Quantity.</summary>
     <Fact>
     Public Sub ManageInColumnKeepsTheMeasuresOfItsHeaderMenu()
         Try
@@ -278,7 +278,7 @@ Public Class PivotExploreTests
         DashboardTests.MouseClick(MyToggle.Owner, MyToggle.Bounds, 1)
     End Sub
 
-    ''' <summary>Issue 65: the Product button's View toggles show, Members pressed; Pivot sets the hierarchy's view and VisualTotals its visual totals, each running the pivot again.</summary>
+    ''' <summary>The Product button's View toggles show, Members pressed; Pivot sets the hierarchy's view and VisualTotals its visual totals, each running the pivot again.</summary>
     <Fact>
     Public Sub TheViewTogglesSetTheHierarchysViewAndVisualTotals()
         Try
@@ -296,7 +296,7 @@ Public Class PivotExploreTests
         End Try
     End Sub
 
-    ''' <summary>Issue 64: a row hierarchy's button shows its tool tip's text, not its markup.</summary>
+    ''' <summary>A row hierarchy's button shows its tool tip's text, not its markup.</summary>
     <Fact>
     Public Sub ARowHierarchysToolTipShowsItsText()
         Try

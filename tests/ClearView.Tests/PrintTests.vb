@@ -32,7 +32,7 @@ Public Class PrintTests
         Assert.Equal(118, mvarWindow.CVPageSettings.Margins.Left)
         Assert.Equal(30D, CType(RibbonItem("RNBMarginsTop"), C1.Win.C1Ribbon.RibbonNumericBox).Value)
         Assert.Equal(Cursors.Default, mvarWindow.Cursor)
-        ' issue 54: the margin boxes show their value beside their spin buttons, the header and footer font sizes theirs beside their arrows
+        ' the margin boxes show their value beside their spin buttons, the header and footer font sizes theirs beside their arrows
         Dim MyMargins As List(Of NumericUpDown) = FindAll(Of NumericUpDown)(mvarWindow).Where(Function(b) b.Value = 30).ToList()
         Assert.Equal(4, MyMargins.Count)
         Assert.All(MyMargins, Sub(b) Assert.InRange(TextRenderer.MeasureText(b.Text, b.Font).Width, 1, b.Controls.Cast(Of Control)().Single(Function(c) TypeOf c IsNot TextBox).Left))
@@ -106,7 +106,7 @@ Public Class PrintTests
 
     ''' <summary>
     ''' Shows the Page Layout tab as a click on its header does and lets the window answer; fails, rather than hangs the run,
-    ''' when the window stops answering (issue 50: the tab's numeric boxes sized their tool strip hosts without end).
+    ''' when the window stops answering (the tab's numeric boxes sized their tool strip hosts without end).
     ''' </summary>
     Private Sub ShowPageLayoutTab()
         Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
@@ -212,7 +212,7 @@ Public Class PrintTests
         Assert.Equal(Cursors.Default, mvarWindow.Cursor)
     End Sub
 
-    ''' <summary>The chart prints whole on its page, and stands where it stood in its panel after the print (issue 51).</summary>
+    ''' <summary>The chart prints whole on its page, and stands where it stood in its panel after the print.</summary>
     <Fact>
     Public Sub PrintOfAPivotGraphShowsTheWholeChartOnItsPageAndLeavesItInPlace()
         Dim MySource As DataSource = SampleSource()

@@ -112,7 +112,7 @@ Public Class RankDesignerTests
     End Sub
 
     ''' <summary>
-    ''' Issue 70: a real right-click on Category shows Add to Row Area, on France Add to Filter Area (both were hidden, so
+    ''' A real right-click on Category shows Add to Row Area, on France Add to Filter Area (both were hidden, so
     ''' only a drag filled those lists); real clicks on each and on its entry fill the rows and the filter.
     ''' </summary>
     <Fact>

@@ -42,7 +42,7 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>
-    ''' Issue 64 item 6: of two reports, the first current, File > Close > Close Active Document shows the other and the
+    ''' Of two reports, the first current, File > Close > Close Active Document shows the other and the
     ''' status bar follows it, as a click on its tab does.
     ''' </summary>
     <Fact>

@@ -149,7 +149,7 @@ Public Class RepositoryTests
     End Sub
 
     ''' <summary>
-    ''' Issue 74: Connect fills no name from the first database listed; the user's pick of PowerPanelsRepository does.
+    ''' Connect fills no name from the first database listed; the user's pick of PowerPanelsRepository does.
     ''' </summary>
     <Fact>
     Public Sub TheRepositoryConnectsWithTheReadmeLoginAsAnAdministratorAndRefusesAWrongPassword()
@@ -252,7 +252,7 @@ Public Class RepositoryTests
     End Sub
 
     ''' <summary>
-    ''' Issue 71: after the menu's Rename, a real double-click on the selected report opens it and begins no rename (Mono
+    ''' After the menu's Rename, a real double-click on the selected report opens it and begins no rename (Mono
     ''' began one at the first press, and the second fell into the edit box).
     ''' </summary>
     <Fact>
@@ -299,7 +299,7 @@ Public Class RepositoryTests
     End Sub
 
     ''' <summary>
-    ''' Issue 85: a user group renamed in the administration window takes a new user (the group kept its old name, which
+    ''' A user group renamed in the administration window takes a new user (the group kept its old name, which
     ''' AddUser sent, so no user was added and the dialog stayed open).
     ''' </summary>
     <Fact>

@@ -86,7 +86,7 @@ Public MustInherit Class SampleWindowTests
 
     ''' <summary>
     ''' Clicks the ribbon item where the window shows it: the tool strip item at the middle of its laid out bounds, found from
-    ''' the window down through the visible controls at that point (issue 50: a tool bar's hosted strip was on no group).
+    ''' the window down through the visible controls at that point (a tool bar's hosted strip was on no group).
     ''' </summary>
     Protected Sub ClickWhereShown(ByVal MyItem As C1.Win.C1Ribbon.RibbonItem)
         Dim MyStripItem As ToolStripItem = CType(GetType(C1.Win.C1Ribbon.RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
@@ -103,7 +103,7 @@ Public MustInherit Class SampleWindowTests
     End Sub
 
     ''' <summary>
-    ''' Clicks the tool strip item through its strip's own mouse events at its middle, as a click there raises them (issue 54:
+    ''' Clicks the tool strip item through its strip's own mouse events at its middle, as a click there raises them (
     ''' the strip raises ItemClicked before the item's Click).
     ''' </summary>
     Friend Shared Sub ClickOnStrip(ByVal MyStripItem As ToolStripItem)

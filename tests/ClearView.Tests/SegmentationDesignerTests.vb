@@ -74,7 +74,7 @@ Public Class SegmentationDesignerTests
     End Sub
 
     ''' <summary>
-    ''' Issue 51: New Window on the designed segmentation draws its segments there too, and the new window's Segmentation
+    ''' New Window on the designed segmentation draws its segments there too, and the new window's Segmentation
     ''' Analysis tab shows its groups under the first commit's captions.
     ''' </summary>
     <Fact>
@@ -108,7 +108,7 @@ Public Class SegmentationDesignerTests
         Assert.Equal({"Bikes=39300", "Clothing=1000", "Accessories=912"}, MySegments)
     End Sub
 
-    ''' <summary>Issue 70: two members of one hierarchy in the filter list slice the segmentation by the member the WITH makes of both.</summary>
+    ''' <summary>Two members of one hierarchy in the filter list slice the segmentation by the member the WITH makes of both.</summary>
     <Fact>
     Public Sub TwoFilterMembersOfAHierarchySliceTheSegmentation()
         Dim MySegments As String() = Design(Sub(MyDialog)

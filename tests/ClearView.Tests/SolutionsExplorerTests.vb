@@ -312,7 +312,7 @@ Public Class SolutionsExplorerTests
     End Sub
 
     ''' <summary>
-    ''' Issue 51: a report or a folder pasted on a folder the tree has not opened yet (after Refresh) is listed there with
+    ''' A report or a folder pasted on a folder the tree has not opened yet (after Refresh) is listed there with
     ''' what the folder held.
     ''' </summary>
     <Fact>

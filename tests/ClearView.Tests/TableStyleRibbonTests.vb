@@ -64,7 +64,7 @@ Public Class TableStyleRibbonTests
         Dim MyBold As RibbonToggleButton = StylesItem(Of RibbonToggleButton)("RGFont", "RBBold")
 
         StylesItem(Of RibbonButton)("RGSelectedField", "RBStlyeAxisRow").PerformClick()
-        ' issue 54: Bold clicked where the Styles tab shows it, its Font group scrolled into view
+        ' Bold clicked where the Styles tab shows it, its Font group scrolled into view
         Dim MyRibbon As C1Ribbon = FindAll(Of C1Ribbon)(mvarWindow).Single()
         MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of RibbonTab)().Single(Function(t) t.Name = "RTStyles")
         Dim MyFlow As FlowLayoutPanel = FindAll(Of FlowLayoutPanel)(MyRibbon).Single(Function(f) f.Visible)
@@ -81,7 +81,7 @@ Public Class TableStyleRibbonTests
         Assert.NotEqual(C1.Win.C1FlexGrid.BorderStyleEnum.Double, MyTable.GetCellStyle(MyRow, MyColumn).Border.Style)
     End Sub
 
-    ''' <summary>Issue 54: the Fore Color picker, given the selected field's colour, keeps its caption on the strip's background and shows the colour in a bar beneath it.</summary>
+    ''' <summary>The Fore Color picker, given the selected field's colour, keeps its caption on the strip's background and shows the colour in a bar beneath it.</summary>
     <Fact>
     Public Sub TheForeColorPickerShowsTheFieldsColourBelowItsReadableCaption()
         ExecuteSampleReport()
