@@ -57,7 +57,7 @@ Public Class DashboardTests
         Dim MyHeader As CPHeader = Panels()(0).CPHeaders(0)
         MouseClick(Panels()(0), MyHeader.DrawBounds, 3)
         Assert.True(MyHeader.PopupMenu.Visible)
-        Assert.False(CType(mvarWindow, Form).ContextMenuStrip IsNot Nothing AndAlso CType(mvarWindow, Form).ContextMenuStrip.Visible)
+        Assert.False(mvarWindow.ContextMenuStrip IsNot Nothing AndAlso mvarWindow.ContextMenuStrip.Visible)
         Dim MyInsert As ToolStripMenuItem = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem)().Any(Function(i) i.Text = "Web Page..."))
         MouseClick(MyHeader.PopupMenu, MyInsert.Bounds, 1)
         Assert.True(MyInsert.DropDown.Visible)

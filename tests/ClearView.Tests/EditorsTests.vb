@@ -30,7 +30,7 @@ Public Class EditorsTests
                 New Type() {GetType(IPowerPanel).MakeByRefType(), GetType(DataSource).MakeByRefType()}, Nothing)
         End If
         Assert.NotNull(MyNew)
-        Using MyForm As Form = CType(MyNew.Invoke(New Object() {CType(mvarWindow, IPowerPanel), SampleSource()}), Form)
+        Using MyForm As Form = CType(MyNew.Invoke(New Object() {mvarWindow, SampleSource()}), Form)
             MyForm.Show()
             Application.DoEvents()
             Assert.True(MyForm.Visible)

@@ -67,7 +67,7 @@ Public Class ExceptionRibbonTests
                                      MyTimer.Stop()
                                      Dim MyValue As C1.Win.C1InputPanel.InputNumericBox = FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(MyDialog).Single().Items.OfType(Of C1.Win.C1InputPanel.InputNumericBox)().Single(Function(i) i.Name = "C1Value")
                                      ' the Value box is shown under its Setting header (the header's group stayed closed)
-                                     MyShown = CDec(MyValue.Value) = 10 AndAlso MyValue.Control.Visible
+                                     MyShown = MyValue.Value = 10 AndAlso MyValue.Control.Visible
                                      MyValue.Value = 1
                                      FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.OfType(Of RibbonButton)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
                                  End Sub

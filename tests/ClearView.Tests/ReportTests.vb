@@ -18,7 +18,7 @@ Public Class ReportTests
     Public Sub ExecuteOpensAReportOfOneOlapPanel()
         Dim MySource As DataSource = SampleSource()
         Dim MyBuilder As New Cydalio.OlapParser.ParserBuilder(MySource.Cube)
-        MyBuilder.ColumnParser.AddParserObject(New Cydalio.OlapParser.ParserObject(CObj(MySource.Cube.Measures(0))))
+        MyBuilder.ColumnParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MySource.Cube.Measures(0)))
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")

@@ -15,7 +15,7 @@ Public Class CalculatedMemberOperationTests
     Public Sub ANewMemberJoinsItsAxisAndTheTableRunsAgain()
         Using MyForm As New Form(), MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyCube As Cube = MyTable.Cube
             Dim MyMeasures As Hierarchy = MyCube.Dimensions.Cast(Of Dimension)().Single(Function(d) d.IsMeasureDimension).Hierarchies(0)
             ' the table shown as the cube browser builds it: a measure on columns, the years on rows
             Dim MyBuilder As New ParserBuilder(MyCube)

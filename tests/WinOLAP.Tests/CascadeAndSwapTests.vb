@@ -13,7 +13,7 @@ Public Class CascadeAndSwapTests
 
     ' The sales amount by year, sliced by France.
     Private Shared Function YearsByCountry(ByVal MyTable As PivotTable) As ParserBuilder
-        Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+        Dim MyCube As Cube = MyTable.Cube
         Dim MyBuilder As New ParserBuilder(MyCube)
         MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
         MyBuilder.RowParser.AddParserObject(New ParserObject(MyCube.Dimensions("[Date]").Hierarchies(0).Levels(1)))
@@ -28,7 +28,7 @@ Public Class CascadeAndSwapTests
     Public Sub APickedMemberCascadesIntoTheSlicerOfTheNextTable()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyCube As Cube = MyTable.Cube
             MyTable.ExecuteQuery(YearsByCountry(MyTable))
             SamplePivotTable.WaitForQuery(MyTable)
             Assert.Equal({"49,026.00", "38,519.00"}, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1))})

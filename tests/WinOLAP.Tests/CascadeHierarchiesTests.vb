@@ -13,7 +13,7 @@ Public Class CascadeHierarchiesTests
     Public Sub APickedMemberGivesTheHierarchiesOfItsAxis()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyCube As Cube = MyTable.Cube
 
             Dim MyHierarchies As New DBHierarchies
             MyTable.PrepareHierarchies(MyHierarchies, MyCube.MemberFromUniqueName("[Date].[Calendar].[Year].&[2023]"))

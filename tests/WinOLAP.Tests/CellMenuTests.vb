@@ -47,7 +47,7 @@ Public Class CellMenuTests
     Public Sub ADataCellsMenuDrillsItsMember()
         Using MyForm As New HostForm() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyCube As Cube = MyTable.Cube
             Dim MyBuilder As New ParserBuilder(MyCube)
             MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
             MyBuilder.RowParser.AddParserObject(New ParserObject(MyCube.Dimensions("[Date]").Hierarchies(0).Levels(1)))

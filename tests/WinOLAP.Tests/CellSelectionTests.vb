@@ -31,7 +31,7 @@ Public Class CellSelectionTests
     Public Sub ABlockOfDataCellsIsReportedWithItsStatistics()
         Using MyForm As New HostForm(), MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyCube As Cube = MyTable.Cube
             Dim MyBuilder As New ParserBuilder(MyCube)
             MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
             MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Cost]")))

@@ -20,7 +20,7 @@ Public Class CellTooltipTests
     Public Sub ADataCellShowsItsMeasureValueAndMembers()
         Using MyForm As New HostForm() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(MyTable.Cube, Cydalio.Connectors.Olap.Cube)
+            Dim MyCube As Cydalio.Connectors.Olap.Cube = MyTable.Cube
             Dim MyBuilder As New Cydalio.OlapParser.ParserBuilder(MyCube)
             MyBuilder.ColumnParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
             MyBuilder.RowParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MyCube.Dimensions("[Date]").Hierarchies(0).Levels(1)))

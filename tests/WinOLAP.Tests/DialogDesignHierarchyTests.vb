@@ -23,7 +23,7 @@ Public Class DialogDesignHierarchyTests
     <Fact>
     Public Sub OkGivesTheListedAndTickedMembers()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
-            Dim MyCube As Cube = CType(MySample.Table.Cube, Cube)
+            Dim MyCube As Cube = MySample.Table.Cube
             Dim MyCalendar As Hierarchy = MyCube.Dimensions("[Date]").Hierarchies(0)
             ' The database lists whole levels (the (All) level holds its one member).
             MyCube.Database.LoadAllMembers = True

@@ -38,7 +38,7 @@ Public Class ReportSheetTests
                 Assert.Equal({"Top", "Bottom"}, MyViewers.Select(Function(v) v.Name))
                 Assert.Equal({"Links", "Notes"}, MyViewers(0).SmartPanels.Cast(Of SmartPanel)().Select(Function(p) p.Name))
                 Assert.Equal({"Orders"}, MyViewers(1).SmartPanels.Cast(Of SmartPanel)().Select(Function(p) p.Name))
-                Dim MyFirst As SmartPanel = CType(MyViewers(0).SmartPanels(0), SmartPanel)
+                Dim MyFirst As SmartPanel = MyViewers(0).SmartPanels(0)
                 Assert.Same(MyFirst, MySheet.CurrentPanel)
                 Assert.Equal("Links", CType(MyFirst.Tag, ReportPanelType).Text)
             End Using
