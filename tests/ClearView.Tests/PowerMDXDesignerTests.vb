@@ -29,8 +29,7 @@ Public Class PowerMDXDesignerTests
             Assert.False(MyDesigner.DialogOk)
 
             ' A measure on the columns gives a query.
-            Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
-            Dim MyMeasure As Object = MyCube.Measures(0)
+            Dim MyMeasure As Object = MySource.Cube.Measures(0)
             Dim MyColumns As DataOlapReport = MyLists.Single(Function(l) l.DataType = DataOlapReportEnum.ColumnData)
             MyColumns.Items.Add(New ListViewItem("measure") With {.Tag = MyMeasure})
             MyDesigner.UpdateData(True)
