@@ -156,7 +156,7 @@ Public Class GraphRibbonTests
         Assert.Equal(Not MyHeaderShown, MyGraph.Header.Visible)
         Assert.False(MyGraph.ChartArea.AxisX.Visible)
         Assert.Equal(1, MyGraph.AxisYFormat)
-        Assert.Equal(CType(1, C1.Win.C1Chart.FormatEnum), MyGraph.ChartArea.AxisY.AnnoFormat)
+        Assert.Equal(C1.Win.C1Chart.FormatEnum.NumericManual, MyGraph.ChartArea.AxisY.AnnoFormat)
         Assert.Equal("2.50 K", 2500.0R.ToString(MyGraph.ChartArea.AxisY.AnnoFormatString))
         Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
         Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
