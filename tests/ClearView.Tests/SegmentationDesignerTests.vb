@@ -75,7 +75,7 @@ Public Class SegmentationDesignerTests
 
     ''' <summary>
     ''' New Window on the designed segmentation draws its segments there too, and the new window's Segmentation
-    ''' Analysis tab shows its groups under the first commit's captions.
+    ''' Analysis tab shows its groups under their captions.
     ''' </summary>
     <Fact>
     Public Sub ANewWindowOfTheSegmentationDrawsItsSegmentsToo()
