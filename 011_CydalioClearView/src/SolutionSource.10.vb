@@ -78,7 +78,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
             Case MenuItem.Tag.GetType Is GetType(SolutionFolder)
                 Folder = CType(MenuItem.Tag, SolutionFolder)
 
-                DataSourceClient = CType(Folder.Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient)
+                DataSourceClient = Folder.Solution.DataSourceClient
 
                 ' The folder's DataSourceClient is handed to the dialog, and "MSOLAP" restricts
                 ' the choice to the OLAP provider.
@@ -146,7 +146,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
             Case MenuItem.Tag.GetType Is GetType(SolutionFolder)
                 Folder = CType(MenuItem.Tag, SolutionFolder)
 
-                DataSourceClient = CType(Folder.Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient)
+                DataSourceClient = Folder.Solution.DataSourceClient
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
@@ -206,7 +206,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 ' Same selection flow as the OLAP query and DAX handlers, restricted to "MSOLAP"
                 ' sources.
-                DataSourceClient = CType(Folder.Solution.DataSourceClient, DataSourceClient)
+                DataSourceClient = Folder.Solution.DataSourceClient
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try

@@ -46,7 +46,7 @@ Partial Public Class SolutionSource
          ' neither case and leaves the source as Nothing.
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
+            dataSourceClient = solutionFolder.Solution.DataSourceClient
             ' This command passes "MSSQL" to the selection dialog, where the analysis commands
             ' pass "MSOLAP".
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
@@ -56,7 +56,7 @@ Partial Public Class SolutionSource
                   .Font = Me.Font
                   .ShowDialog(Me)
                   If .DialogOk AndAlso Not .DataSource Is Nothing Then
-                     myDataSource = CType(.DataSource, DataSource)
+                     myDataSource = .DataSource
                   End If
                End With
 
@@ -142,7 +142,7 @@ Partial Public Class SolutionSource
       Select Case True
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
+            dataSourceClient = solutionFolder.Solution.DataSourceClient
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
                "MSOLAP", ColorSchema, Me)
             Try
@@ -150,7 +150,7 @@ Partial Public Class SolutionSource
                   .Font = Me.Font
                   .ShowDialog(Me)
                   If .DialogOk AndAlso Not .DataSource Is Nothing Then
-                     dataSource = CType(.DataSource, DataSource)
+                     dataSource = .DataSource
                   End If
                End With
 
@@ -186,7 +186,7 @@ Partial Public Class SolutionSource
       Select Case True
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
+            dataSourceClient = solutionFolder.Solution.DataSourceClient
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
               "MSOLAP", ColorSchema, Me)
             Try
@@ -194,7 +194,7 @@ Partial Public Class SolutionSource
                   .Font = Me.Font
                   .ShowDialog(Me)
                   If .DialogOk AndAlso Not .DataSource Is Nothing Then
-                     dataSource = CType(.DataSource, DataSource)
+                     dataSource = .DataSource
                   End If
                End With
 
@@ -228,13 +228,13 @@ Partial Public Class SolutionSource
       If Not items.Tag.GetType Is GetType(SolutionFile) Then Exit Sub
 
       ' A file that is already open is skipped, so it never gets a second window.
-      If Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(items.Tag, SolutionFile)) Then
+      If Not Me.Caller.IsSolutionFileOpened(CType(items.Tag, SolutionFile)) Then
          ' Content that is not ReportSheetTypes throws here. Nothing content passes the cast
          ' and is caught on the next line.
-         sheetTypes = CType(CType(items.Tag, SolutionFile).ReportSheetTypes, ReportSheetTypes)
+         sheetTypes = CType(items.Tag, SolutionFile).ReportSheetTypes
          If Not sheetTypes Is Nothing Then
             ' The MDI parent form acts as the panel for the new window.
-            panel = CType(Me.Caller, IPowerPanel)
+            panel = Me.Caller
             window = New PowerWindow(panel, sheetTypes)
             window.Text = CType(items.Tag, SolutionFile).Name
             window.Show()

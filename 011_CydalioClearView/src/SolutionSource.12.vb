@@ -45,7 +45,7 @@ Partial Public Class SolutionSource
         ' Check MetaData Type
         If oMenuItem.Tag.GetType() IsNot GetType(SolutionFile) Then Exit Sub
 
-        If Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(oMenuItem.Tag, SolutionFile)) Then
+        If Not Me.Caller.IsSolutionFileOpened(CType(oMenuItem.Tag, SolutionFile)) Then
             Execute(CType(oMenuItem.Tag, SolutionFile))
         End If
 
@@ -175,11 +175,11 @@ Partial Public Class SolutionSource
                     ' Same connection string, or the ID already exists on the target, uses the
                     ' two-argument Copy. Any other case also passes DeepLook.
                     If String.Equals(oDSC.RootFolder, oCopyDS.DataSourceClient.RootFolder) Then
-                        oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
+                        oDS = oCopyDS.Clone(oDSC, vNewName)
                     ElseIf oDSC.IsDataSourceIDExists(oCopyDS) Then
-                        oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
+                        oDS = oCopyDS.Clone(oDSC, vNewName)
                     Else
-                        oDS = CType(oCopyDS.Clone(oDSC, vNewName, oCopyDS.DataSourceID), DataSource)
+                        oDS = oCopyDS.Clone(oDSC, vNewName, oCopyDS.DataSourceID)
                     End If
 
                     If oDS IsNot Nothing Then
@@ -197,7 +197,7 @@ Partial Public Class SolutionSource
                         End If
 
                         ' This runs only after the copy is created and registered.
-                        CType(Me.Caller, IStatusBar).InitialiseRibbon()
+                        Me.Caller.InitialiseRibbon()
                         Me.InitialiseDataSources()
                     End If
                 End If
@@ -247,10 +247,10 @@ Partial Public Class SolutionSource
                             Dim oTreeNode As TreeNode
 
                             ' A cut report that is open is closed first, after telling the user, as Delete does.
-                            If mvarPPCopyObject.Operation = PPCopyObject.OperationEnum.Cut AndAlso CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(mvarPPCopyObject.Tag, SolutionFile)) Then
+                            If mvarPPCopyObject.Operation = PPCopyObject.OperationEnum.Cut AndAlso Me.Caller.IsSolutionFileOpened(CType(mvarPPCopyObject.Tag, SolutionFile)) Then
                                 If MessageBox.Show("The report '" & CType(mvarPPCopyObject.Tag, SolutionFile).Name & "' will be closed." & vbCrLf & "Do you want to continue?", _
                                                    "Paste", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No Then Exit Sub
-                                CType(Me.Caller, ISolutionClientObjects).OnCloseDocument(CType(mvarPPCopyObject.Tag, SolutionFile))
+                                Me.Caller.OnCloseDocument(CType(mvarPPCopyObject.Tag, SolutionFile))
                             End If
                             newFile = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFile), Nothing)
                             If newFile IsNot Nothing Then

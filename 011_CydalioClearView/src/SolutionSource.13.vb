@@ -59,7 +59,7 @@ Partial Public Class SolutionSource
                             Success = True
                             ' From here on, DataObject is the edited copy returned by the dialog,
                             ' not the original tag object.
-                            DataObject = CType(DialogCube.DataSource, DataSource)
+                            DataObject = DialogCube.DataSource
                         End If
                     End Using
 
@@ -83,7 +83,7 @@ Partial Public Class SolutionSource
                         DialogSQL.ShowDialog(Me)
                         If DialogSQL.DialogOk AndAlso DialogSQL.DataSource IsNot Nothing Then
                             Success = True
-                            DataObject = CType(DialogSQL.DataSource, DataSource)
+                            DataObject = DialogSQL.DataSource
                         End If
                     End Using
 
@@ -105,7 +105,7 @@ Partial Public Class SolutionSource
 
         ElseIf mnuEdit.Tag.GetType Is GetType(SolutionFile) Then
             MySolution = CType(mnuEdit.Tag, SolutionFile)
-            ReportSheets = CType(MySolution.ReportSheetTypes, ReportSheetTypes)
+            ReportSheets = MySolution.ReportSheetTypes
 
             ' Count panels that already have a data source. At 0 nothing happens, at 1 that panel
             ' is applied without asking, and above 1 the user chooses.

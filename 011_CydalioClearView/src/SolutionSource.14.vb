@@ -148,13 +148,13 @@ Partial Public Class SolutionSource
 
         ' The solution attached to this workbook's document is preferred. Otherwise the first
         ' loaded solution is used.
-        IBaseDocument = CType(Me.Caller.CurrentDocument, Cydalio.Win.OLAP.Source.IBaseDocument)
+        IBaseDocument = Me.Caller.CurrentDocument
 
         '<summary>
         '-Only if this workbook contains the solution document
         '</summary>
         If IBaseDocument IsNot Nothing AndAlso IBaseDocument.CurrentSolution IsNot Nothing Then
-            Solution = CType(IBaseDocument.CurrentSolution, Cydalio.Solutions.Solution)
+            Solution = IBaseDocument.CurrentSolution
         End If
 
         If Solution Is Nothing Then
@@ -171,7 +171,7 @@ Partial Public Class SolutionSource
 
         DataSource = Nothing
 
-        DialogueSelectDataSource = New Cydalio.Win.Connection.DialogSelectDataSource(CType(Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient), CType(Me.Caller.ImageList16, System.Windows.Forms.ImageList), "MSOLAP", Me.ColorSchema, Me)
+        DialogueSelectDataSource = New Cydalio.Win.Connection.DialogSelectDataSource(Solution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
         Try
             DialogueSelectDataSource.License = Me.License
             DialogueSelectDataSource.ShowDialog(Me)
@@ -179,7 +179,7 @@ Partial Public Class SolutionSource
             ' A data source is taken only when the dialog reports a confirmed selection. Otherwise
             ' DataSource stays Nothing and the function returns Nothing.
             If DialogueSelectDataSource.DialogOk AndAlso DialogueSelectDataSource.DataSource IsNot Nothing Then
-                DataSource = CType(DialogueSelectDataSource.DataSource, Cydalio.Solutions.DataSource)
+                DataSource = DialogueSelectDataSource.DataSource
             End If
         Finally
             If DialogueSelectDataSource IsNot Nothing Then
@@ -195,7 +195,7 @@ Partial Public Class SolutionSource
         '-Set the datasource to root cube
         '-If datasource is set to root cube then check the cubes
         '</summary>
-        OlapCube = CType(DataSource.Cube, Cydalio.Connectors.Olap.Cube)
+        OlapCube = DataSource.Cube
 
         If OlapCube Is Nothing Then
             Return Nothing
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
             Return Nothing
         End If
 
-        CurrentPowerPanel = CType(Me.Caller, IPowerPanel)
+        CurrentPowerPanel = Me.Caller
 
         If CurrentPowerPanel Is Nothing Then
             Return Nothing

@@ -46,10 +46,10 @@ Partial Public Class SolutionSource
 
         ' The solution of the document bound to the tree comes first; without one, the first
         ' loaded solution is used.
-        source = CType(Me.Caller.CurrentDocument, IBaseDocument)
+        source = Me.Caller.CurrentDocument
 
         If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
-            solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
+            solution = source.CurrentSolution
         End If
 
         If solution Is Nothing Then
@@ -62,7 +62,7 @@ Partial Public Class SolutionSource
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSourceClient, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(solution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 
@@ -77,11 +77,11 @@ Partial Public Class SolutionSource
 
         ' The panel is checked only after the data source dialog, so the user can pick a
         ' source and still get Nothing.
-        panel = CType(Me.Caller, IPowerPanel)
+        panel = Me.Caller
 
         If panel Is Nothing Then Return Nothing
 
-        cube = CType(solutionDS.Cube, Cydalio.Connectors.Olap.Cube)
+        cube = solutionDS.Cube
 
         If cube Is Nothing Then Return Nothing
 
@@ -125,7 +125,7 @@ Partial Public Class SolutionSource
 
         ' Unlike GetPivotData, the panel is checked first, so no dialog opens without an
         ' active panel.
-        panel = CType(Me.Caller, IPowerPanel)
+        panel = Me.Caller
 
         If panel Is Nothing Then Return Nothing
 
@@ -135,10 +135,10 @@ Partial Public Class SolutionSource
 
         solution = Nothing
 
-        source = CType(Me.Caller.CurrentDocument, IBaseDocument)
+        source = Me.Caller.CurrentDocument
 
         If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
-            solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
+            solution = source.CurrentSolution
         End If
 
         If solution Is Nothing Then
@@ -151,7 +151,7 @@ Partial Public Class SolutionSource
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSourceClient, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(solution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 
@@ -164,7 +164,7 @@ Partial Public Class SolutionSource
 
         txtQuery = String.Empty
 
-        cube = CType(solutionDS.Cube, Cydalio.Connectors.Olap.Cube)
+        cube = solutionDS.Cube
 
         If cube Is Nothing Then Return Nothing
 

@@ -27,9 +27,9 @@ Partial Public Class SolutionSource
         If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim Solution As Solution = Nothing
-        Dim document As IBaseDocument = CType(Me.Caller.CurrentDocument, IBaseDocument)
+        Dim document As IBaseDocument = Me.Caller.CurrentDocument
         If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
-            Solution = CType(document.CurrentSolution, Solution)
+            Solution = document.CurrentSolution
         End If
         ' Falls back to the first solution when the active document has none.
         If Solution Is Nothing Then
@@ -87,9 +87,9 @@ Partial Public Class SolutionSource
         If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim solution As Solution = Nothing
-        Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.Caller.CurrentDocument, Cydalio.Win.OLAP.Source.IBaseDocument)
+        Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = Me.Caller.CurrentDocument
         If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
-            solution = CType(document.CurrentSolution, Solution)
+            solution = document.CurrentSolution
         End If
         If solution Is Nothing Then
             solution = Me.SolutionClient.Solutions(0)
@@ -111,7 +111,7 @@ Partial Public Class SolutionSource
 
         ' A rank analysis needs a current cube with at least one measure, so this is checked
         ' before the designer opens.
-        Dim cubeList As Cydalio.Connectors.Olap.Cube = CType(dataSource.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim cubeList As Cydalio.Connectors.Olap.Cube = dataSource.Cube
         If cubeList Is Nothing Then Return Nothing
         If cubeList.Measures Is Nothing Then Return Nothing
         If cubeList.Measures.Count <= 0 Then Return Nothing

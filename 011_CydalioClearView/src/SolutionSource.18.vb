@@ -42,7 +42,7 @@ Partial Public Class SolutionSource
             MyDialog.ShowDialog(Me)
             If MyDialog.DialogOk Then
                 ' DirectCast lets Nothing through but throws if SAData holds another type.
-                MySegmentation = DirectCast(MyDialog.SAData, BIAnalysis.Segmentation.SAData)
+                MySegmentation = MyDialog.SAData
             End If
         End Using
 
@@ -88,7 +88,7 @@ Partial Public Class SolutionSource
             Using MyDialog As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
-                    MyDataSource = CType(MyDialog.DataSource, DataSource)
+                    MyDataSource = MyDialog.DataSource
                 End If
             End Using
         Else
@@ -102,7 +102,7 @@ Partial Public Class SolutionSource
             Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
-                    MyDataSource = CType(MyDialog.DataSource, DataSource)
+                    MyDataSource = MyDialog.DataSource
                 End If
             End Using
         End If
@@ -141,7 +141,7 @@ Partial Public Class SolutionSource
         Using MyDialog As New DialogDesignRankAnalysis(DesignPanel, MyDataSource)
             MyDialog.ShowDialog(Me)
             If MyDialog.DialogOk Then
-                MyRankAnalysis = DirectCast(MyDialog.RSData, BIAnalysis.RankStability.RSData)
+                MyRankAnalysis = MyDialog.RSData
             End If
         End Using
         If MyRankAnalysis Is Nothing Then
@@ -184,7 +184,7 @@ Partial Public Class SolutionSource
             MyDialog.ShowDialog(Me)
             If MyDialog.DialogOk Then
                 ' A cancelled designer leaves Parser as Nothing.
-                Parser = DirectCast(MyDialog.ParserBuilder, OlapParser.ParserBuilder)
+                Parser = MyDialog.ParserBuilder
             End If
         End Using
 
@@ -199,7 +199,7 @@ Partial Public Class SolutionSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
-        CType(Me.Caller, IExecuteDocuments).Execute(MySheets, True)
+        Me.Caller.Execute(MySheets, True)
 
     End Sub
 
@@ -216,7 +216,7 @@ Partial Public Class SolutionSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
-        CType(Me.Caller, IExecuteDocuments).Execute(MySheets, True)
+        Me.Caller.Execute(MySheets, True)
     End Sub
 
     ''' <summary>

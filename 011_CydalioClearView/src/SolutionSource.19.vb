@@ -40,7 +40,7 @@ Partial Public Class SolutionSource
             ElseIf MySolutionFile.ReportSheetTypes.Count <= 0 Then
                 'Files that are not external reports are not considered
             Else
-                DirectCast(Me.Caller, IExecuteDocuments).Execute(MySolutionFile.ReportSheetTypes, MySolutionFile.Name, True)
+                Me.Caller.Execute(MySolutionFile.ReportSheetTypes, MySolutionFile.Name, True)
             End If
         End If
     End Sub
@@ -161,7 +161,7 @@ Partial Public Class SolutionSource
             Else
                 myReportSheet = CType(myMenuItem.Tag, ReportSheetTypes)
                 ' The new dashboard is named after the connected solution client.
-                CType(Me.Caller, IExecuteDocuments).Execute(myReportSheet, myMenuItem.Text, False)
+                Me.Caller.Execute(myReportSheet, myMenuItem.Text, False)
             End If
         End If
     End Sub

@@ -403,7 +403,7 @@ Partial Public Class SolutionSource
                 ' The main window must implement ISolutionClientObjects, or this cast throws and no
                 ' file menu is built. Edit is disabled while the file is already open, but Execute
                 ' stays available.
-                mnuFileEdit.Enabled = Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(oSolutionFile)
+                mnuFileEdit.Enabled = Not Me.Caller.IsSolutionFileOpened(oSolutionFile)
                 mnuFileEdit.Tag = MyDataObject
                 AddHandler mnuFileProperties.Click, AddressOf OnMenuProperties
                 mnuFileProperties.Image = Me.ImageList.Images(18)

@@ -148,7 +148,7 @@ Partial Public Class SolutionSource
                     Exit Sub
                 End If
 
-                lblnIsAllowed = CType(lobjDS.DataSourceClient, Cydalio.Solutions.DataSourceClient).RenameDatasource(e.Label, lobjDS, lllngAppError)
+                lblnIsAllowed = lobjDS.DataSourceClient.RenameDatasource(e.Label, lobjDS, lllngAppError)
 
                 If Not lblnIsAllowed Then
                     e.CancelEdit = True

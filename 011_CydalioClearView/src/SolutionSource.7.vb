@@ -61,7 +61,7 @@ Partial Public Class SolutionSource
             End If
         End If
 
-        newSolution = CType(Cydalio.Solutions.Solution.CreateInstance(Me.SolutionClient, Location, True), Solution)
+        newSolution = Cydalio.Solutions.Solution.CreateInstance(Me.SolutionClient, Location, True)
         errorInfo = Nothing
 
         exist = newSolution.IsValid
@@ -253,7 +253,7 @@ Partial Public Class SolutionSource
             Exit Sub
         End If
 
-        server = CType(dataSource.Cube.Server, Cydalio.Connectors.Olap.Server)
+        server = dataSource.Cube.Server
         server.Disconnect(True)
 
         dataSource.Disconnect()

@@ -43,7 +43,7 @@ Partial Public Class SolutionSource
 
                 Dim dataSourceClient As DataSourceClient = CType(mnuItem.Tag, DataSourceClient)
 
-                If CType(Me.Caller, ISolutionClientObjects).IsDocumentsOpened(True) Then
+                If Me.Caller.IsDocumentsOpened(True) Then
                     MessageBox.Show("All opened documents should be closed before refreshing.", _
                                     "Refresh", _
                                     MessageBoxButtons.OK, _
@@ -63,7 +63,7 @@ Partial Public Class SolutionSource
 
                 ' Checked before Refresh, so the folder is left untouched while any document
                 ' is open.
-                If CType(Me.Caller, ISolutionClientObjects).IsDocumentsOpened(True) Then
+                If Me.Caller.IsDocumentsOpened(True) Then
                     MessageBox.Show("All opened documents should be closed before refreshing.", _
                                     "Refresh", _
                                     MessageBoxButtons.OK, _
@@ -254,7 +254,7 @@ Partial Public Class SolutionSource
                 ' When the report is open the prompt gains two lines, for example "'Sales'
                 ' will be deleted permanently.", then "The report 'Sales' will be closed.",
                 ' then "Do you want to continue?".
-                If CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
+                If Me.Caller.IsSolutionFileOpened(reportFile) Then
                     msg = msg & vbCrLf
                     msg = msg & "The report '" & reportFile.Name & "' will be closed."
                     msg = msg & vbCrLf
@@ -271,11 +271,11 @@ Partial Public Class SolutionSource
 
                     ' Asked again after confirmation, and the document is closed before its
                     ' file is removed.
-                    If CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
-                        CType(Me.Caller, ISolutionClientObjects).OnCloseDocument(reportFile)
+                    If Me.Caller.IsSolutionFileOpened(reportFile) Then
+                        Me.Caller.OnCloseDocument(reportFile)
                     End If
 
-                    solutionFolder2 = CType(reportFile.SolutionFolder, SolutionFolder)
+                    solutionFolder2 = reportFile.SolutionFolder
 
                     ' With no parent folder the method returns before the file is deleted,
                     ' although an open report has already been closed at this point.
