@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
             If Me.ActivePivotTableControl IsNot Nothing Then
                 Return CType(Me.ActivePivotTableControl, Cydalio.Win.OLAP.IPivotTableStyle)
             ElseIf Me.PivotTable IsNot Nothing Then
-                Return CType(Me.PivotTable, Cydalio.Win.OLAP.IPivotTableStyle)
+                Return Me.PivotTable
             Else
                 Return Nothing
             End If
@@ -122,7 +122,7 @@ Partial Public Class PowerPanels
             If Me.ActivePivotTableControl IsNot Nothing Then
                 Return CType(Me.ActivePivotTableControl, Cydalio.Olap.Data.IPivotStyle)
             ElseIf Me.PivotTable IsNot Nothing Then
-                Return CType(Me.PivotTable, Cydalio.Olap.Data.IPivotStyle)
+                Return Me.PivotTable
             Else
                 Return Nothing
             End If

@@ -71,17 +71,17 @@ Partial Public Class PowerPanels
     ' CurrentPivotStyle unchanged.
     If lItem Is Nothing Then Return
 
-    lCellStyle = CType(lPivotTableStyle.GetSelectedStyle(lItem), C1.Win.C1FlexGrid.CellStyle)
+    lCellStyle = lPivotTableStyle.GetSelectedStyle(lItem)
     lStyleNames = String.Empty
 
     If lCellStyle IsNot Nothing Then
       Me.RSBPivotStyle.Tag = lItem
-      lStyleNames = CStr(lPivotTableStyle.GetSelectedStyleName(lItem))
+      lStyleNames = lPivotTableStyle.GetSelectedStyleName(lItem)
 
     Else
       Me.RSBPivotStyle.Tag = Cydalio.Win.OLAP.PivotTableStyles.None
-      lCellStyle = CType(lPivotTableStyle.GetSelectedStyle(Me.RSBPivotStyle.Tag), C1.Win.C1FlexGrid.CellStyle)
-      lStyleNames = CStr(lPivotTableStyle.GetSelectedStyleName(Me.RSBPivotStyle.Tag))
+      lCellStyle = lPivotTableStyle.GetSelectedStyle(Me.RSBPivotStyle.Tag)
+      lStyleNames = lPivotTableStyle.GetSelectedStyleName(Me.RSBPivotStyle.Tag)
 
     End If
 

@@ -19,7 +19,7 @@ Partial Public Class PowerPanels
         Try
             ' A result that is not a CellStyle makes CType throw, which the Catch absorbs. Nothing
             ' exits before any button changes.
-            Dim myStyle As C1.Win.C1FlexGrid.CellStyle = CType(SelectedStyle, C1.Win.C1FlexGrid.CellStyle)
+            Dim myStyle As C1.Win.C1FlexGrid.CellStyle = SelectedStyle
             If myStyle Is Nothing Then Exit Sub
 
             ' All toggles are cleared before the edit and set again from the style afterwards.

@@ -39,7 +39,7 @@ Partial Public Class PowerPanels
                             ' Only the first loaded solution is searched for the file. An empty
                             ' solution list throws here, and the outer Catch then stops the
                             ' remaining files without any message.
-                            MySolution = CType(mS(0).GetExternalSolutionFile(MyFile), Solutions.SolutionFile)
+                            MySolution = mS(0).GetExternalSolutionFile(MyFile)
                             If MySolution IsNot Nothing Then
                                 SolutionSource.ExecuteExternalReport(MySolution)
                             End If
@@ -106,7 +106,7 @@ Partial Public Class PowerPanels
             If Me.DCStartPage IsNot Nothing Then
                 ' A start page that is not a DockStartPage makes this cast throw, and all startup
                 ' objects are then skipped.
-                Dim MyObjects As List(Of Solutions.SolutionFile) = CType(Me.DCStartPage, DockStartPage).GetStartupObjects
+                Dim MyObjects As List(Of Solutions.SolutionFile) = Me.DCStartPage.GetStartupObjects
                 If Not (MyObjects Is Nothing) AndAlso MyObjects.Count > 0 Then
                     Dim mySolutionFile As Solutions.SolutionFile
                     For Each mySolutionFile In MyObjects
@@ -208,7 +208,7 @@ ExitProcess:
             IsNull = MyCurrentDocument Is Nothing
             If IsNull Then GoTo NoCurrentDocument
             ' The cast is not guarded. A current sheet of another type throws to the caller.
-            MySheet = CType(MyCurrentDocument.CurrentSheet, Win.OLAP.Source.CVReportSheet)
+            MySheet = MyCurrentDocument.CurrentSheet
             GoTo ExitProcess
 NoCurrentDocument:
             MySheet = Nothing
@@ -273,13 +273,13 @@ ExitProcess:
 #Region "Properties"
     Public ReadOnly Property SolutionSource() As SolutionSource Implements IPowerPanel.SolutionSource
         Get
-            Return CType(Me.SolutionsSource, SolutionSource)
+            Return Me.SolutionsSource
         End Get
     End Property
     Public ReadOnly Property SolutionClient As SolutionClient Implements IPowerPanel.SolutionClient
         Get
             ' No null check here, unlike Solution. Callers need SolutionsSource to be set.
-            Return CType(Me.SolutionsSource.SolutionClient, Cydalio.Solutions.SolutionClient)
+            Return Me.SolutionsSource.SolutionClient
         End Get
     End Property
     Public ReadOnly Property Solution As Solutions.Solution Implements IPowerPanel.Solution

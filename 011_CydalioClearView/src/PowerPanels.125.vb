@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
 
         Select Case MyDataSourceType
             Case "MSOLAP"
-                Dim myPivotTable As PivotTable = CType(Me.PivotTable, PivotTable)
+                Dim myPivotTable As PivotTable = Me.PivotTable
                 Dim myQuery As IQuery = Nothing
                 If myPivotTable IsNot Nothing Then
                     myQuery = myPivotTable
@@ -35,17 +35,17 @@ Partial Public Class PowerPanels
                 If myQuery IsNot Nothing Then
                     ' The cube dialog starts from the current pivot table's client, so it
                     ' opens on that pivot's connection.
-                    myClient = CType(myQuery.QueryDataSource.DataSourceClient, DataSourceClient)
+                    myClient = myQuery.QueryDataSource.DataSourceClient
                     Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, Me.ImageList16, Me.ColorSchema)
                         myDialog.ShowDialog(Me)
                         If myDialog.DialogOk AndAlso myDialog.DataSource IsNot Nothing Then
-                            MyDataSource = CType(myDialog.DataSource, DataSource)
+                            MyDataSource = myDialog.DataSource
                         End If
                     End Using
                 End If
 
             Case "MSSQL"
-                Dim myOLAPSource As PivotTable = CType(Me.PivotTable, PivotTable)
+                Dim myOLAPSource As PivotTable = Me.PivotTable
                 Dim mySourceQuery As IQuery = Nothing
                 If myOLAPSource IsNot Nothing Then
                     mySourceQuery = myOLAPSource
@@ -54,11 +54,11 @@ Partial Public Class PowerPanels
                 If mySourceQuery IsNot Nothing Then
                     ' The SQL form is seeded the same way, from the current pivot table's
                     ' client.
-                    myClient = CType(mySourceQuery.QueryDataSource.DataSourceClient, DataSourceClient)
+                    myClient = mySourceQuery.QueryDataSource.DataSourceClient
                     Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, Me.ImageList16, Me.ColorSchema)
                         myConnection.ShowDialog(Me)
                         If myConnection.DialogOk AndAlso myConnection.DataSource IsNot Nothing Then
-                            MyDataSource = CType(myConnection.DataSource, DataSource)
+                            MyDataSource = myConnection.DataSource
                         End If
                     End Using
                 End If
@@ -169,7 +169,7 @@ Partial Public Class PowerPanels
                 myDialog.InitialiseControls(myPivotParameter)
                 myDialog.ShowDialog(Me)
                 If myDialog.DialogOk Then
-                    myResult = CType(myDialog.LinkedParameters, LinkedParameters)
+                    myResult = myDialog.LinkedParameters
                 End If
             End Using
 

@@ -31,7 +31,7 @@ Partial Public Class PowerPanels
 
             Dim S As String
 
-            S = CType(MyParameter.Prompt, String)
+            S = MyParameter.Prompt
             ' Captions over 20 characters are cut to 20 and followed by "...". A 25-character
             ' caption therefore shows 23 characters.
             If S.Length > 20 Then
@@ -53,7 +53,7 @@ Partial Public Class PowerPanels
                 RTB.Text = MyParameter.DefaultValue
             End If
 
-            Select Case CType(MyParameter.Type, PivotParameterTypeEnum)
+            Select Case MyParameter.Type
                 Case PivotParameterTypeEnum.ParamString
                     Dim RB As CVRibbonButton
                     RB = New CVRibbonButton("...")

@@ -39,7 +39,7 @@ Partial Public Class PowerPanels
         If bReturn = True Then Exit Sub
         pp = DirectCast(rib.Tag, PivotParameter)
         ' The parameter's Parent must implement IQuery, otherwise the cast throws.
-        bReturn = DirectCast(pp.Query, IQuery).ChangeValue(pp)
+        bReturn = pp.Query.ChangeValue(pp)
     End Sub
 
     Private Sub OnRNBParameterChanged(ByVal MySender As Object, ByVal e As EventArgs)
@@ -129,7 +129,7 @@ Partial Public Class PowerPanels
         Dim bReturn As Boolean
 
         ' The active table must be a PivotTable or Nothing, otherwise the cast throws.
-        pvt = DirectCast(Me.PivotTable, PivotTable)
+        pvt = Me.PivotTable
         oQuery = Nothing
         bReturn = pvt IsNot Nothing
         If bReturn = True Then oQuery = pvt

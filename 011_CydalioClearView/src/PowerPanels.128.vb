@@ -120,10 +120,10 @@ Partial Public Class PowerPanels
                     ' last.
                     Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pvtData.RowCount.ToString + " ,"
 
-                    status = CType(Me.SBPanelInfo, RibbonLabel)
+                    status = Me.SBPanelInfo
                     status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pvtData.ColumnCount.ToString + " ,"
 
-                    status = CType(Me.SBPanelInfo, RibbonLabel)
+                    status = Me.SBPanelInfo
                     status.Text = status.Text + My.Resources.CellsCaption + ": " + pvtData.CellCount.ToString
 
                 ElseIf pivotTbl.QueryUsageMode = QueryUsageMode.Query Then
@@ -143,10 +143,10 @@ Partial Public Class PowerPanels
 
                     Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pivotTbl.GetSmartTableFromCellset(False).SmartRows.Count.ToString + " ,"
 
-                    status = CType(Me.SBPanelInfo, RibbonLabel)
+                    status = Me.SBPanelInfo
                     status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pivotTbl.GetSmartTableFromCellset(False).SmartColumns.Count.ToString + " ,"
 
-                    status = CType(Me.SBPanelInfo, RibbonLabel)
+                    status = Me.SBPanelInfo
                     ' Cells are columns times rows of the result table, for example 5 columns and
                     ' 12 rows give 60.
                     status.Text = status.Text + My.Resources.CellsCaption + ": " + (pivotTbl.GetSmartTableFromCellset(False).SmartColumns.Count * pivotTbl.GetSmartTableFromCellset(False).SmartRows.Count).ToString
@@ -172,7 +172,7 @@ Partial Public Class PowerPanels
                 ' label stays a placeholder for SQL.
                 Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + sqlTbl.Rows.Count.ToString + " ,"
 
-                status = CType(Me.SBPanelInfo, RibbonLabel)
+                status = Me.SBPanelInfo
                 status.Text = status.Text + My.Resources.ColumnsCaption + ": " + sqlTbl.Cols.Count.ToString + " ,"
 
             Case TypeOf activeDoc.Content Is DAXTable
@@ -193,7 +193,7 @@ Partial Public Class PowerPanels
 
                 Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + daxTbl.Rows.Count.ToString + " ,"
 
-                status = CType(Me.SBPanelInfo, RibbonLabel)
+                status = Me.SBPanelInfo
                 status.Text = status.Text + My.Resources.ColumnsCaption + ": " + daxTbl.Cols.Count.ToString + " ,"
 
             Case TypeOf activeDoc.Content Is Cydalio.BIAnalysis.Segmentation.SegmentationControl

@@ -149,7 +149,7 @@ Partial Public Class PowerPanels
                     ' Documents without a solution never match.
                     MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing
                     If MyFoundSolution Then
-                        MySolFile = CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile)
+                        MySolFile = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile
                         ' A folder counts as open when any document's solution file shares its
                         ' folder (its Location).
                         MyFoundSolution = MySolFile.Location = MySolutionFolder.DisplayLocation
@@ -213,7 +213,7 @@ Partial Public Class PowerPanels
                 For Each MyTabPage In DockingTabFill.TabPages
                     ' Pages that are no document (the start page) are passed over, as IsSolutionFileOpened passes them.
                     If TypeOf MyTabPage Is Cydalio.Win.OLAP.Source.IBaseDocument AndAlso Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.GetType Is GetType(SolutionFile) Then
-                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile).FullName = MySolutionFile.FullName Then
+                        If CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.FullName = MySolutionFile.FullName Then
                             MyFoundDocument = True
                             Exit For
                         End If

@@ -106,7 +106,7 @@ Partial Public Class PowerPanels
                     Dim MySolutionFile As SolutionFile = Nothing
                     ' The file always goes into the first solution, so at least one must be
                     ' loaded.
-                    MySolutionFile = CType(Me.SolutionClient.Solutions(0).GetExternalSolutionFile(MyOpenFileDialog.FileName), SolutionFile)
+                    MySolutionFile = Me.SolutionClient.Solutions(0).GetExternalSolutionFile(MyOpenFileDialog.FileName)
                     If MySolutionFile IsNot Nothing Then
                         CType(Me.SolutionSource, SolutionSource).ExecuteExternalReport(MySolutionFile)
                     End If

@@ -95,7 +95,7 @@ Partial Public Class PowerPanels
     Dim myDockDocument As DockMultiReport
 
     ' Clicking the split button itself always opens the 1X2 layout.
-    myDockDocument = New DockMultiReport(Me, DirectCast(PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution), ReportSheetTypes))
+    myDockDocument = New DockMultiReport(Me, PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution))
     With myDockDocument
       .TabCaption = "Dashboard"
     End With
@@ -246,7 +246,7 @@ Partial Public Class PowerPanels
     Try
       ' If the cube is of another type, DirectCast throws, and the Catch below ends the call
       ' without opening anything.
-      Dim c As Cydalio.Connectors.Olap.Cube = DirectCast(myPivot.PivotData.Cube, Cydalio.Connectors.Olap.Cube)
+      Dim c As Cydalio.Connectors.Olap.Cube = myPivot.PivotData.Cube
 
       If c Is Nothing Then
         Return

@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
         ' The active pivot table keeps the query history that is navigated.
         Select Case True
             Case Me.PivotTable IsNot Nothing
-                objDocument = CType(Me.PivotTable, Cydalio.Solutions.IQueryHistory)
+                objDocument = Me.PivotTable
         End Select
 
         If objDocument IsNot Nothing Then
@@ -76,7 +76,7 @@ Partial Public Class PowerPanels
         ' click would navigate.
         Select Case True
             Case Me.PivotTable IsNot Nothing
-                objDocument = CType(Me.PivotTable, Cydalio.Solutions.IQueryHistory)
+                objDocument = Me.PivotTable
         End Select
 
         If objDocument IsNot Nothing Then

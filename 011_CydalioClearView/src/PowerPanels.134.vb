@@ -136,7 +136,7 @@ Partial Public Class PowerPanels
         Try
             ' If Sheet is not a CVReportSheet, CType throws and the catch below turns the
             ' command into a no-op.
-            Dim roCVReport As CVReportSheet = CType(roBCSysDoc.CurrentSheet, CVReportSheet)
+            Dim roCVReport As CVReportSheet = roBCSysDoc.CurrentSheet
 
             If roCVReport IsNot Nothing Then
 

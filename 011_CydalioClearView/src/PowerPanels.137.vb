@@ -65,7 +65,7 @@ Partial Public Class PowerPanels
         ' OnRBStartPage ignores its sender, so Nothing is passed.
         OnRBStartPage(Nothing, EventArgs.Empty)
 
-        CType(DCStartPage, DockStartPage).AddReportGroup(True)
+        DCStartPage.AddReportGroup(True)
 
     End Sub
 

@@ -57,7 +57,7 @@ Partial Public Class PowerPanels
 
         If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
-        MyPivotMeasures = CType(MyPivotTable.PivotData.PivotMeasures.Clone, PivotMeasures)
+        MyPivotMeasures = MyPivotTable.PivotData.PivotMeasures.Clone
 
         If MyPivotMeasures Is Nothing Then Exit Sub
 
@@ -210,7 +210,7 @@ Partial Public Class PowerPanels
         Dim MyPivotTable As PivotTable
         Dim MyDescriptionNull As Boolean
 
-        MyDistributionAnalysis = DirectCast(Me.DistributionAnalysis, IDistributionAnalysis)
+        MyDistributionAnalysis = Me.DistributionAnalysis
         MyDescriptionNull = MyDistributionAnalysis.Description Is Nothing
 
         If MyDescriptionNull = True Then Exit Sub

@@ -122,7 +122,7 @@ Partial Public Class PowerPanels
         ' InitialiseDistribution is called only when the chosen type differs from the
         ' open analysis. Re-clicking the active toggle therefore triggers no refresh.
         If myChanged Then
-            myDistributionAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
+            myDistributionAnalysis = Me.DistributionAnalysis
             If myDistributionAnalysis Is Nothing Then Return
             If myDistributionAnalysis.BalanceValueType <> myBalanceValueType Then
                 ' Parameters are applied before the refresh, so the refresh draws with the new
@@ -145,7 +145,7 @@ Partial Public Class PowerPanels
         If mvarFirstPass Then Return
         If MySender Is Nothing Then Return
 
-        myDistributionAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
+        myDistributionAnalysis = Me.DistributionAnalysis
         If myDistributionAnalysis Is Nothing Then Return
 
         myColor = myDistributionAnalysis.ReferenceColor

@@ -15,7 +15,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub OnRBGraphReset(ByVal MySender As Object, ByVal e As System.EventArgs)
         If MySender Is Nothing Then Exit Sub
-        Dim MyActivePivot As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim MyActivePivot As PivotGraph = Me.PivotGraph
         If MyActivePivot Is Nothing Then Exit Sub
         MyActivePivot.Legend.Text = ""
 

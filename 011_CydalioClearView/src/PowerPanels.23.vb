@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
     Private Sub OnRTBGridLinesAxisX(MySender As Object, e As System.EventArgs) Handles RTBGridLinesAxisXNone.Click, RTBGridLinesAxisXMajor.Click, RTBGridLinesAxisXMinor.Click, RTBGridLinesAxisXBoth.Click
         ' With no current graph, or a hidden one, nothing is changed and the toggles keep
         ' their state.
-        Dim MyPivotGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim MyPivotGraph As PivotGraph = Me.PivotGraph
         If MyPivotGraph Is Nothing Then Return
         If Not MyPivotGraph.Visible Then Return
         If MySender Is Nothing Then Return

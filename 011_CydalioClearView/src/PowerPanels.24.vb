@@ -31,7 +31,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub OnRTBGridLinesAxisY(ByVal MySender As Object, ByVal e As System.EventArgs) Handles RTBGridLinesAxisYNone.Click, RTBGridLinesAxisYMajor.Click, RTBGridLinesAxisYMinor.Click, RTBGridLinesAxisYBoth.Click
         If MySender Is Nothing Then Return
-        Dim GraphPivotPanel As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim GraphPivotPanel As PivotGraph = Me.PivotGraph
         If GraphPivotPanel Is Nothing Then Return
         If Not GraphPivotPanel.Visible Then Return
         ' A click on the RMGridLinesAxisY menu itself changes neither the chart nor the button

@@ -30,7 +30,7 @@ Partial Public Class PowerPanels
    Exit Sub
   End If
 
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
+  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = Me.PivotGraph
   ' With no chart, or a hidden one, the axis and the button states stay untouched.
   If GraphArea Is Nothing Then
    Exit Sub
@@ -71,7 +71,7 @@ Partial Public Class PowerPanels
    Exit Sub
   End If
 
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
+  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = Me.PivotGraph
   If GraphArea Is Nothing Then
    Exit Sub
   End If

@@ -38,7 +38,7 @@ Partial Public Class PowerPanels
 
         ' CType gives Nothing only when no control is returned. A control of another type
         ' raises InvalidCastException, so the check below does not catch it.
-        Dim graph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim graph As PivotGraph = Me.PivotGraph
         If graph Is Nothing Then
             Exit Sub
         End If

@@ -52,7 +52,7 @@ Partial Public Class PowerPanels
     If MySender Is Nothing Then Exit Sub
 
     ' CType throws if Me.PivotGraph is neither a PivotGraph nor Nothing.
-    MyGraph = CType(Me.PivotGraph, PivotGraph)
+    MyGraph = Me.PivotGraph
     If MyGraph Is Nothing Then Exit Sub
 
     ' Senders are matched by reference, and only the first matching case applies. A sender that

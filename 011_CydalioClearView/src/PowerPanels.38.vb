@@ -22,7 +22,7 @@ Partial Public Class PowerPanels
         If MySender Is Nothing Then Exit Sub
 
         ' The current sheet's graph; with none the click does nothing.
-        Pivot = CType(Me.PivotGraph, PivotGraph)
+        Pivot = Me.PivotGraph
         If Pivot Is Nothing Then Exit Sub
         If Pivot.ChartArea Is Nothing Then Exit Sub
         If Pivot.ChartGroups Is Nothing Then Exit Sub

@@ -129,7 +129,7 @@ Partial Public Class PowerPanels
 
         ' The enum value decides which element the explorer edits. The footer handler passes
         ' Footer.
-        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Header)
+        Graph2DStylesExplorer.InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Header)
 
     End Sub
 
@@ -152,7 +152,7 @@ Partial Public Class PowerPanels
 
         End If
 
-        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Footer)
+        Graph2DStylesExplorer.InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Footer)
 
     End Sub
 

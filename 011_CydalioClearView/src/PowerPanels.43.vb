@@ -16,7 +16,7 @@ Partial Public Class PowerPanels
         If mvarFiregraph Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.PivotGraph, PivotGraph)
+        oGraph = Me.PivotGraph
         If oGraph Is Nothing Then Exit Sub
 
         ' Setting the flag makes any handler that checks mvarFiregraph exit while opacity is
@@ -45,7 +45,7 @@ Partial Public Class PowerPanels
         If mvarFirstPass = True Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.PivotGraph, PivotGraph)
+        oGraph = Me.PivotGraph
         If oGraph Is Nothing Then Exit Sub
 
         oGraph.Chart.ChartGroups(0).UseVisualEffects = rcbVisualEffectsEnable.Checked
@@ -63,7 +63,7 @@ Partial Public Class PowerPanels
         If mvarFiregraph Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.PivotGraph, PivotGraph)
+        oGraph = Me.PivotGraph
         If oGraph Is Nothing Then Exit Sub
 
         ' While visual effects are off, slider changes are dropped rather than stored, so turning
@@ -113,7 +113,7 @@ Partial Public Class PowerPanels
     ''' effects; the switch itself stays enabled.
     ''' </summary>
     Private Sub SetVisualEffectsControls()
-        Dim oGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim oGraph As PivotGraph = Me.PivotGraph
         Dim IsEnabled As Boolean = oGraph IsNot Nothing AndAlso oGraph.Chart.ChartGroups(0).UseVisualEffects
 
         RGVisualEffectsColors.Enabled = IsEnabled

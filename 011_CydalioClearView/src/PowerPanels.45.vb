@@ -25,7 +25,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        mvarPivotGraph = CType(Me.PivotGraph, PivotGraph)
+        mvarPivotGraph = Me.PivotGraph
         If mvarPivotGraph Is Nothing Then Exit Sub
 
         ' Only the first chart group is read or changed; if it is hidden, the buttons keep their
@@ -105,7 +105,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        mvarPivotGraph = CType(Me.PivotGraph, PivotGraph)
+        mvarPivotGraph = Me.PivotGraph
         If mvarPivotGraph Is Nothing Then Exit Sub
 
         If Not Graph2DStylesExplorer.Visible Then
@@ -127,7 +127,7 @@ Partial Public Class PowerPanels
         End Select
 
         ' The Chart style is passed whichever tab was selected.
-        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(mvarPivotGraph, PivotGraphSelectedStyleEnum.Chart)
+        Graph2DStylesExplorer.InitialiseStyles(mvarPivotGraph, PivotGraphSelectedStyleEnum.Chart)
     End Sub
 #End Region
 #End Region

@@ -32,7 +32,7 @@ Partial Public Class PowerPanels
 
 		' With no active 3D chart there are no styles to edit, so the launcher click does
 		' nothing.
-		Graph3D = CType(Me.PivotGraph3D, Cydalio.Win.OLAP.PivotGraph3D)
+		Graph3D = Me.PivotGraph3D
 		If Graph3D Is Nothing Then
 			Return
 		End If

@@ -67,8 +67,8 @@ Partial Public Class PowerPanels
 
         ' CType passes Nothing through but throws if the active panel or editor is of another
         ' type.
-        smartPanel = CType(Me.CurrentPanel, Cydalio.Win.Controls.SmartPanel)
-        report = CType(Me.CurrentSheet, CVReportSheet)
+        smartPanel = Me.CurrentPanel
+        report = Me.CurrentSheet
 
         If smartPanel Is Nothing Then
             Return
@@ -78,7 +78,7 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        multiReport = CType(report.OwnerDocument, CVMultiReport)
+        multiReport = report.OwnerDocument
         If multiReport Is Nothing Then
             Return
         End If
@@ -196,8 +196,8 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub PreparePanelLinkMenus()
         Me.PreparePastePanelMenus()
-        Dim MySheet As CVReportSheet = CType(Me.CurrentSheet, CVReportSheet)
-        Dim MyPanel As SmartPanel = CType(Me.CurrentPanel, SmartPanel)
+        Dim MySheet As CVReportSheet = Me.CurrentSheet
+        Dim MyPanel As SmartPanel = Me.CurrentPanel
         If MySheet Is Nothing OrElse MyPanel Is Nothing Then Return
         Dim MyLinks As CascadePanels = MySheet.NextCascadePanels(MyPanel)
         If MyLinks Is Nothing Then Return

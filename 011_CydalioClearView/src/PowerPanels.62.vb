@@ -30,7 +30,7 @@ Partial Public Class PowerPanels
             Try
                 Dim rpt As DockMultiReport = TryCast(Me.CurrentDocument, DockMultiReport)
                 If rpt.CVReportSheets.Count = 0 Then Return
-                xr2 = CType(rpt.CurrentSheet, CVReportSheet)
+                xr2 = rpt.CurrentSheet
                 If xr2 Is Nothing Then Return
                 If xr2.Controls.Count <= 0 Then Return
 

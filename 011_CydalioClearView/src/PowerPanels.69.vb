@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
         PivotGraphPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraphPanel Is Nothing Then Exit Sub
 
-        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
+        PivotGraphMeasures = MyPivotTable.PivotData.PivotMeasures
         If PivotGraphMeasures Is Nothing Then Exit Sub
         If PivotGraphMeasures.Count <= 0 Then Exit Sub
 
@@ -105,7 +105,7 @@ Partial Public Class PowerPanels
 
             GraphMenuQuery = New PivotGraphQuery
             GraphMenuQuery.Caption = PivotGraphMeasure.Caption
-            GraphMenuQuery.UniqueName = CType(PivotGraphMeasure, PivotMeasure).Name
+            GraphMenuQuery.UniqueName = PivotGraphMeasure.Name
             GraphMenuQuery.PanelID = CType(PivotGraphPanel, SmartPanel).ID
             ' A per-measure query keeps the single measure in Tag, while the all-measures
             ' queries below keep the collection.
@@ -197,7 +197,7 @@ Partial Public Class PowerPanels
         PivotGraph3DPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraph3DPanel Is Nothing Then Exit Sub
 
-        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
+        PivotGraphMeasures = MyPivotTable.PivotData.PivotMeasures
         If PivotGraphMeasures Is Nothing Then Exit Sub
         If PivotGraphMeasures.Count <= 0 Then Exit Sub
 

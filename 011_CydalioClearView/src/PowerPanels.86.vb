@@ -79,7 +79,7 @@ Partial Public Class PowerPanels
         Dim mvarDocumentName As String, mvarMyDocument As IBaseDocument
         Dim mvarMyReport As Global.PowerPanels.Repositories.Report, mvarReportGroup As Global.PowerPanels.Repositories.ReportGroup
         Dim mvarRepositoryConnection As FormRepositoryReport, mvarCount As Boolean
-        mvarMyDocument = CType(Me.CurrentDocument, IBaseDocument)
+        mvarMyDocument = Me.CurrentDocument
         mvarCount = Not mvarMyDocument Is Nothing
         If Not mvarCount Then Exit Sub
         mvarDocumentName = CType(mvarMyDocument, System.Windows.Forms.Control).Text
@@ -90,7 +90,7 @@ Partial Public Class PowerPanels
         mvarReportGroup = Nothing
 
         'Connecting to the general repository
-        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList16, Me.ColorSchema)
+        mvarRepositoryConnection = New FormRepositoryReport(Me.SolutionClient.PowerPanelsRepositories, Me.ImageList16, Me.ColorSchema)
         ' The dialog is disposed in Finally, even if ShowDialog throws.
         Try
             'Selecting the report group
@@ -99,8 +99,8 @@ Partial Public Class PowerPanels
             Call mvarRepositoryConnection.ShowDialog()
             mvarCount = mvarRepositoryConnection.DialogOk
             If mvarCount Then
-                mvarMyReport = CType(mvarRepositoryConnection.Report, Global.PowerPanels.Repositories.Report)
-                mvarReportGroup = CType(mvarRepositoryConnection.ParentGroup, Global.PowerPanels.Repositories.ReportGroup)
+                mvarMyReport = mvarRepositoryConnection.Report
+                mvarReportGroup = mvarRepositoryConnection.ParentGroup
             End If
         Finally
             'Cleaning up

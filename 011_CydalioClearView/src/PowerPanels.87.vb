@@ -197,14 +197,14 @@ Partial Public Class PowerPanels
     ''' </summary>
     Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
-            Dim r As CVReportSheet = CType(Me.CurrentSheet, CVReportSheet)
+            Dim r As CVReportSheet = Me.CurrentSheet
             If r Is Nothing Then
                 Return Nothing
             End If
             If r.SQLTable Is Nothing Then
                 Return Nothing
             End If
-            Return CType(r.SQLTable, Cydalio.Win.OLAP.SQLTable)
+            Return r.SQLTable
         End Get
     End Property
 

@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
                 If String.IsNullOrEmpty(myPivotGraph.UniqueName) Then Return
                 If String.IsNullOrEmpty(myPivotGraph.PanelID) Then Return
                 '>Get the document.
-                myDoc = DirectCast(GetDocumentByPanelID(PanelID), IBaseDocument)
+                myDoc = GetDocumentByPanelID(PanelID)
                 '> return if document is nothing
                 If myDoc Is Nothing Then Return
                 ' The document is found through the sender's panel, but the graph goes to the
@@ -85,10 +85,10 @@ Partial Public Class PowerPanels
                 ' When the query carries no setting, the default setting for its graph type is
                 ' used.
                 If myPivotGraphSetting Is Nothing Then
-                    myPivotGraphSetting = DirectCast(PivotGraphSetting(myPivotGraph.Type), PivotGraphSetting)
+                    myPivotGraphSetting = PivotGraphSetting(myPivotGraph.Type)
                 End If
                 '>Display a pivot graph here based on the result in segmentation.
-                myPivot = DirectCast(MySender.GetPivotGraph(myPivotGraphSetting, myPivotGraph), PivotGraph)
+                myPivot = MySender.GetPivotGraph(myPivotGraphSetting, myPivotGraph)
                 If Not myPivot Is Nothing Then
                     ' The graph is given its panel and added to the viewer between BeginInit and
                     ' EndInit.
@@ -201,7 +201,7 @@ Partial Public Class PowerPanels
                 If MyData Is Nothing Then Exit Select
                 '>Get the segmentation.
                 If Not MyData.GetType Is GetType(Cydalio.Olap.Data.Segmentation) Then Exit Select
-                Dim myMeasure As PivotMeasure = DirectCast(DirectCast(MyData, Cydalio.Olap.Data.Segmentation).PivotMeasure, PivotMeasure)
+                Dim myMeasure As PivotMeasure = DirectCast(MyData, Cydalio.Olap.Data.Segmentation).PivotMeasure
                 If myMeasure Is Nothing Then Return
                 ' Explorers and ribbon are refreshed only when the sender still holds a
                 ' segmentation.
