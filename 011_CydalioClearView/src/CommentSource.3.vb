@@ -140,7 +140,7 @@ Partial Public Class CommentSource
         Try
             result = RTBComments.SelectionFont IsNot Nothing
             If result = False Then Return
-            myFont = CType(RTBComments.SelectionFont, Font)
+            myFont = RTBComments.SelectionFont
             result = RTBComments.SelectionFont.Italic
             If result Then
                 myFontstyle = FontStyle.Regular
@@ -158,7 +158,7 @@ Partial Public Class CommentSource
         Try
             result = RTBComments.SelectionFont IsNot Nothing
             If result = False Then Return
-            myFont = CType(RTBComments.SelectionFont, Font)
+            myFont = RTBComments.SelectionFont
             result = RTBComments.SelectionFont.Underline
             If result Then
                 myFontstyle = FontStyle.Regular

@@ -51,7 +51,7 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             ' CType throws InvalidCastException if the caller's tooltip is not a
             ' C1SuperTooltip.
-            Return CType(Me.mvarCaller.C1SuperTooltip, C1.Win.C1SuperTooltip.C1SuperTooltip)
+            Return Me.mvarCaller.C1SuperTooltip
         End Get
     End Property
 

@@ -170,7 +170,7 @@ Partial Public Class DialogLinkedParameters
 
 							For Each mvarLinkedItem In mvarLinkedParameter.LinkedParameters
 
-								mvarLinkedPivotParameter = CType(mvarDocument.GetParameter(mvarLinkedItem.ID), PivotParameter)
+								mvarLinkedPivotParameter = mvarDocument.GetParameter(mvarLinkedItem.ID)
 
 								If mvarLinkedPivotParameter IsNot Nothing Then _
 								 AddLinkedParameter(mvarLinkedPivotParameter)

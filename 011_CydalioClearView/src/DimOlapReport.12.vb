@@ -79,7 +79,7 @@ Partial Public Class DimOlapReport
 
             MyCalculatedSet = CType(MyMenu.Tag, CalculatedSet)
 
-            MySetHierarchy = CType(CType(MyMenu.Tag, CalculatedSet).Heirarchy, Hierarchy)
+            MySetHierarchy = CType(MyMenu.Tag, CalculatedSet).Heirarchy
             If MySetHierarchy Is Nothing Then Exit Sub
 
             SetChangeMade = False

@@ -100,7 +100,7 @@ Partial Public Class DockMultiReport
 
                                     ' The query's DataSource must be a Solutions.DataSource, or
                                     ' DirectCast throws.
-                                    SinglePanelSheetSource = DirectCast(DirectCast(aSmartPanel.Controls.Item(0), IQuery).QueryDataSource, Solutions.DataSource)
+                                    SinglePanelSheetSource = DirectCast(aSmartPanel.Controls.Item(0), IQuery).QueryDataSource
 
                                     ' The search stops at the first panel whose data location
                                     ' matches.

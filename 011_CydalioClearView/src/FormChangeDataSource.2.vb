@@ -59,14 +59,14 @@ Partial Public Class FormChangeDataSource
         ' With no solution or no client the picker is never shown; a client that is not a
         ' DataSourceClient throws at the cast rather than reaching the check.
         If Me.Solution Is Nothing Then Exit Sub
-        Dim rDataSourceClient As DataSourceClient = CType(Me.Solution.DataSourceClient, DataSourceClient)
+        Dim rDataSourceClient As DataSourceClient = Me.Solution.DataSourceClient
         If rDataSourceClient Is Nothing Then Exit Sub
 
         Using rDialogOpen As New Cydalio.Win.Connection.DialogSelectDataSource(rDataSourceClient, Me.Caller.ImageList32, "MSOLAP", Caller.ColorSchema, Me)
             rDialogOpen.ShowDialog()
             If rDialogOpen.DialogOk Then
                 ' The selection is read inside the Using block, before the picker is disposed.
-                rDataSource = CType(rDialogOpen.DataSource, DataSource)
+                rDataSource = rDialogOpen.DataSource
             End If
         End Using
         ' A cancelled picker leaves the previous find source, tree and host text as they were.

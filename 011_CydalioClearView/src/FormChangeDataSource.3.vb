@@ -98,7 +98,7 @@ Partial Public Class FormChangeDataSource
         ' loop below.
         SolutionFolder.Add(CType(MyParentNode.Tag, Solution).Reports)
       Case (MyParentNode.Tag.GetType Is GetType(SolutionFolder))
-        SolutionFolder = CType(CType(MyParentNode.Tag, SolutionFolder).SolutionFolders, SolutionFolders)
+        SolutionFolder = CType(MyParentNode.Tag, SolutionFolder).SolutionFolders
     End Select
 
     If SolutionFolder Is Nothing Then Exit Sub
@@ -131,7 +131,7 @@ Partial Public Class FormChangeDataSource
     SolutionFiles = Nothing
 
     If MyParentNode.Tag.GetType Is GetType(SolutionFolder) Then
-      SolutionFiles = CType(CType(MyParentNode.Tag, SolutionFolder).SolutionFiles, SolutionFiles)
+      SolutionFiles = CType(MyParentNode.Tag, SolutionFolder).SolutionFiles
     End If
 
     If SolutionFiles Is Nothing Then Exit Sub

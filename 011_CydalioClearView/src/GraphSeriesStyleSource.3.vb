@@ -134,7 +134,7 @@ Partial Public Class GraphSeriesStyleSource
                                 ' combo must list the same series in the same order as this pivot
                                 ' series list. If the list was empty the index is -1 and the Try
                                 ' leaves Series as Nothing.
-                                mvarSeries = CType(MyPivotSeries.Series(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
+                                mvarSeries = MyPivotSeries.Series(cboSelectedSeries.SelectedIndex)
                                 LoadSeriesStyle()
                             End If
                         End If
@@ -195,7 +195,7 @@ Partial Public Class GraphSeriesStyleSource
                         End If
 
                         If MyPivotSeries IsNot Nothing Then
-                            mvarSeries = CType(MyPivotSeries.Series(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
+                            mvarSeries = MyPivotSeries.Series(cboSelectedSeries.SelectedIndex)
                             LoadSeriesStyle()
                         End If
                     End If

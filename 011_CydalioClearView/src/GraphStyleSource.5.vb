@@ -32,7 +32,7 @@ Partial Public Class GraphStyleSource
             ' With ApplyToGraph set, the colour goes to the chart area itself instead of
             ' Style.
             If Me.ApplyToGraph Then
-                Dim x As PivotGraph = CType(Me.PivotGraph2D, PivotGraph)
+                Dim x As PivotGraph = Me.PivotGraph2D
                 If x Is Nothing Then Return
                 x.ChartArea.Style.ForeColor = .Color
             Else
@@ -65,7 +65,7 @@ Partial Public Class GraphStyleSource
             ' Any exception, including a failed cast of PivotGraph2D, is swallowed and the colour
             ' scheme stays as it was.
             Try
-                Dim x As PivotGraph = CType(Me.PivotGraph2D, PivotGraph)
+                Dim x As PivotGraph = Me.PivotGraph2D
                 If x Is Nothing Then Return
                 value = Me.cboColorGeneration.SelectedItem.Text
                 ' The item text must match an enum name exactly, case included. With no match,

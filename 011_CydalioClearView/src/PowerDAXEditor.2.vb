@@ -159,7 +159,7 @@ Partial Public Class PowerDAXEditor
 		Get
             ' The data source's cube; Nothing passes
             ' through as Nothing.
-            Return DirectCast(Me.DataSource.Cube, Cydalio.Connectors.Olap.Cube)
+            Return Me.DataSource.Cube
         End Get
     End Property
 

@@ -137,7 +137,7 @@ Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
             ' The data source's cube, else the table's (an editor opened on a table has no data source). DirectCast
             ' throws if Cube is not a Cube; a Nothing cube comes back as Nothing.
             If mvarDataSource IsNot Nothing Then Return mvarDataSource.Cube
-            Return DirectCast(Me.PivotTable.Cube, Cydalio.Connectors.Olap.Cube)
+            Return Me.PivotTable.Cube
         End Get
     End Property
 

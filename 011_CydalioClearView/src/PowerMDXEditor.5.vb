@@ -59,7 +59,7 @@ Partial Public Class PowerMDXEditor
 
         If SP.CPHeaders.Count <= 0 Then Exit Sub
 
-        Dim Header As CPHeader = CType(SP.CPHeaders(0), CPHeader)
+        Dim Header As CPHeader = SP.CPHeaders(0)
 
         If Header.Tag Is Nothing Then Exit Sub
         ' The Tag type must match ApplicationError exactly; other tags show nothing.

@@ -36,7 +36,7 @@ Partial Public Class PowerSQLEditor
 
         ' DirectCast throws InvalidCastException if the table's source or database is of another
         ' type; Nothing passes through as Nothing.
-        mvarDataSource = DirectCast(MySQLTable.QueryDataSource, Cydalio.Solutions.DataSource)
+        mvarDataSource = MySQLTable.QueryDataSource
         mvarDBDatabase = DirectCast(MySQLTable.DBDatabase, Global.PowerPanels.DBServers.DBDatabase)
 
         mvarIsNew = False

@@ -138,8 +138,8 @@ Partial Public Class PowerSegmentation
                 ' any earlier mvarSAData.
                 DataAvailable = (MySender.PivotHistories.Count > 1)
                 If DataAvailable Then
-                    MySASnapshot = CType(MySender.GetSnapShot(), SASnapshot)
-                    MySAData = CType(MySender.SAData.Clone(False), SAData)
+                    MySASnapshot = MySender.GetSnapShot()
+                    MySAData = MySender.SAData.Clone(False)
                     MySAData.SASnapshot = MySASnapshot
                     Me.mvarSAData = MySAData
                 End If
@@ -205,7 +205,7 @@ Partial Public Class PowerSegmentation
             If MyValue Then
                 ' mvarSegmentationControl must be a SegmentationControl here, or the cast throws
                 ' InvalidCastException.
-                CType(Me.mvarSegmentationControl, SegmentationControl).RunSegmentation(MySegmentation)
+                Me.mvarSegmentationControl.RunSegmentation(MySegmentation)
             End If
         End If
 

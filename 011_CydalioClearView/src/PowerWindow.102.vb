@@ -4,7 +4,7 @@ Partial Public Class PowerWindow
     Public ReadOnly Property IPivotTableStyle() As Cydalio.Win.OLAP.IPivotTableStyle
         Get
             ' The current table's style, when the table keeps one.
-            If TypeOf Me.PivotTable Is Cydalio.Win.OLAP.IPivotTableStyle Then Return DirectCast(CObj(Me.PivotTable), Cydalio.Win.OLAP.IPivotTableStyle)
+            If TypeOf Me.PivotTable Is Cydalio.Win.OLAP.IPivotTableStyle Then Return DirectCast(Me.PivotTable, Cydalio.Win.OLAP.IPivotTableStyle)
             Return Nothing
         End Get
     End Property

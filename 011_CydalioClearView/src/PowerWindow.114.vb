@@ -194,7 +194,7 @@ Partial Public Class PowerWindow
   Public ReadOnly Property CubeObjectsExplorer() As CubeObjectsExplorer Implements IExplorers.CubeObjectsExplorer
     Get
       If Me.mvarCubeObjectsExplorer Is Nothing Then
-        Me.mvarCubeObjectsExplorer = New CubeObjectsExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarCubeObjectsExplorer = New CubeObjectsExplorer(Me.Caller)
         Me.mvarCubeObjectsExplorer.Name = "Cube Objects"
         Me.mvarCubeObjectsExplorer.Text = "Cube Objects"
         Me.DockingTabRight.TabPages.Add(Me.mvarCubeObjectsExplorer)
@@ -211,7 +211,7 @@ Partial Public Class PowerWindow
   Public ReadOnly Property FilterExplorer() As FilterExplorer Implements IExplorers.FilterExplorer
     Get
       If Me.mvarFilterExplorer Is Nothing Then
-        Me.mvarFilterExplorer = New FilterExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarFilterExplorer = New FilterExplorer(Me.Caller)
         Me.mvarFilterExplorer.Name = "Filters"
         Me.mvarFilterExplorer.Text = "Filters"
         Me.DockingTabRight.TabPages.Add(Me.mvarFilterExplorer)
@@ -228,7 +228,7 @@ Partial Public Class PowerWindow
   Public ReadOnly Property ConditionalExplorer() As ConditionalExplorer Implements IExplorers.ConditionalExplorer
     Get
       If Me.mvarConditionalExplorer Is Nothing Then
-        Me.mvarConditionalExplorer = New ConditionalExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarConditionalExplorer = New ConditionalExplorer(Me.Caller)
         Me.mvarConditionalExplorer.Name = "Conditional"
         Me.mvarConditionalExplorer.Text = "Conditional"
         Me.DockingTabRight.TabPages.Add(Me.mvarConditionalExplorer)

@@ -24,7 +24,7 @@ Partial Public Class PowerWindow
         MyPivotTable = Me.PivotTable
         If MyPivotTable Is Nothing Then Exit Sub
         MyPowerPanel = mvarCaller
-        MyMDXDesigner = New PowerMDXDesigner(MyPowerPanel, CType(MyPivotTable.QueryDataSource, DataSource))
+        MyMDXDesigner = New PowerMDXDesigner(MyPowerPanel, MyPivotTable.QueryDataSource)
         Try
             MyMDXDesigner.InitialisePivotTable(MyPivotTable)
             If MyMDXDesigner.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
@@ -188,7 +188,7 @@ Partial Public Class PowerWindow
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
+        objMultiReport = clsReportSheet.OwnerDocument
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count <= 0 Then Exit Sub
@@ -209,7 +209,7 @@ Partial Public Class PowerWindow
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
+        objMultiReport = clsReportSheet.OwnerDocument
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count = 0 Then Exit Sub
@@ -235,7 +235,7 @@ Partial Public Class PowerWindow
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
+        objMultiReport = clsReportSheet.OwnerDocument
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count = 0 Then Exit Sub

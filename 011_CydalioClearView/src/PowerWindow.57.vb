@@ -190,7 +190,7 @@ Partial Public Class PowerWindow
 
 			IsDocumentChanged = True
 
-			MySingleReport = New DockMultiReport(Me, CType(MySolutionFile.ReportSheetTypes, Cydalio.Solutions.ReportSheetTypes))
+			MySingleReport = New DockMultiReport(Me, MySolutionFile.ReportSheetTypes)
 			MySingleReport.CVDocumentSource = Cydalio.Win.OLAP.Source.CVDocumentSourceEnum.Repository
 
 			' The repository name is preferred for the title, and the solution file name is used

@@ -29,7 +29,7 @@ Partial Public Class PowerWindow
             If mvarSheet.DAXTable Is Nothing Then Return Nothing
 
             ' The sheet's table of that kind (005 CVReportSheet.DAXTable).
-            Return CType(mvarSheet.DAXTable, Cydalio.Win.OLAP.DAXTable)
+            Return mvarSheet.DAXTable
         End Get
     End Property
 End Class

@@ -189,7 +189,7 @@ Partial Public Class RepositorySource
             Exit Sub
         End If
 
-        DirectCast(Me.TopLevelControl.FindForm, IExecuteDocuments).Execute(DirectCast(DirectCast(e.Node, TreeNode).Tag, Report))
+        DirectCast(Me.TopLevelControl.FindForm, IExecuteDocuments).Execute(DirectCast(e.Node.Tag, Report))
     End Sub
 #End Region
 

@@ -79,7 +79,7 @@ Partial Public Class RepositorySource
                         If MyLoop Then
 
                             ' As this is an internal function, this is the parent level.
-                            Dim MyAuthenticatedGroups As Global.PowerPanels.Repositories.ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
+                            Dim MyAuthenticatedGroups As Global.PowerPanels.Repositories.ReportGroups = MyPowerPanelsRepository.ReportGroups
 
                             MyLoop = Not (MyAuthenticatedGroups Is Nothing) AndAlso MyAuthenticatedGroups.Count > 0
 
@@ -106,7 +106,7 @@ Partial Public Class RepositorySource
                     Catch ex As Exception
                     End Try
                 Else
-                    MyReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
+                    MyReportGroups = MyPowerPanelsRepository.ReportGroups
 
                     For Each MyReportGroup In MyReportGroups
                         'Add parent node, and also add a dummy node to address the + and - signs of parent node
@@ -136,7 +136,7 @@ Partial Public Class RepositorySource
             Case MyParentNode.Tag.GetType() Is GetType(Global.PowerPanels.Repositories.ReportGroup)
                 MyParentGroup = CType(MyParentNode.Tag, Global.PowerPanels.Repositories.ReportGroup)
 
-                MyChildGroups = CType(MyParentGroup.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
+                MyChildGroups = MyParentGroup.ReportGroups
 
                 MyLoop = Not (MyChildGroups Is Nothing) AndAlso MyChildGroups.Count > 0
 
@@ -198,7 +198,7 @@ Partial Public Class RepositorySource
             MyLoop = MyForm.DialogOk
 
             If MyLoop Then
-                MyPowerPanelsRepository = CType(MyForm.Repository, PowerPanelsRepository)
+                MyPowerPanelsRepository = MyForm.Repository
             End If
 
         Finally
@@ -214,7 +214,7 @@ Partial Public Class RepositorySource
 
         If MyLoop Then
             ' The server appears in the tree only after the solution client accepts it.
-            MyRegistered = CType(Me.Caller.SolutionClient, SolutionClient).RegisterPowerPanelsRepository(MyPowerPanelsRepository, MyApplicationError)
+            MyRegistered = Me.Caller.SolutionClient.RegisterPowerPanelsRepository(MyPowerPanelsRepository, MyApplicationError)
 
             If MyRegistered Then
                 Me.AddServer(MyPowerPanelsRepository)
@@ -264,7 +264,7 @@ Partial Public Class RepositorySource
 
         ' The Try below catches every exception, so the status and cursor reset after it run on
         ' every path past this point.
-        CType(Me.Caller, IStatusBar).SetPanelProgress("Connecting to the Report Server '" & MyPowerPanelsRepository.ServerName & "'", True)
+        Me.Caller.SetPanelProgress("Connecting to the Report Server '" & MyPowerPanelsRepository.ServerName & "'", True)
 
         Try
             Dim MyAuthenticationError As ApplicationError = Nothing
@@ -277,7 +277,7 @@ Partial Public Class RepositorySource
                 ' nodes already shown.
                 mvarSelectedNode.Nodes.Clear()
 
-                Dim MyReportGroups As Global.PowerPanels.Repositories.ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
+                Dim MyReportGroups As Global.PowerPanels.Repositories.ReportGroups = MyPowerPanelsRepository.ReportGroups
 
                 MyLoop = Not (MyReportGroups Is Nothing) AndAlso MyReportGroups.Count > 0
 
@@ -316,7 +316,7 @@ Partial Public Class RepositorySource
         Catch ex As Exception
         End Try
 
-        CType(Me.Caller, IStatusBar).SetPanelProgress("", False)
+        Me.Caller.SetPanelProgress("", False)
 
         Me.Cursor = Cursors.Default
 

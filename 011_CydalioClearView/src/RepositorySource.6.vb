@@ -73,7 +73,7 @@ Partial Public Class RepositorySource
                 Report = CType(Me.SelectedNode.Tag, Report)
                 ' A report's Parent must be a ReportGroup here, or CType throws
                 ' InvalidCastException.
-                ParentGroup = CType(Report.ReportGroup, ReportGroup)
+                ParentGroup = Report.ReportGroup
 
                 ReportName = "'" & Report.ObjectName & "'"
                 ReportName = ReportName & " will be deleted permanently from the repository."

@@ -129,7 +129,7 @@ Partial Public Class SheetSource
         mvarSmartPanel = CType(MySender, Win.Controls.SmartPanel)
         fCheck = mvarSmartPanel.CPHeaders.Count > 0
         If fCheck Then
-            mvarHeader = CType(mvarSmartPanel.CPHeaders(0), Win.Controls.CPHeader)
+            mvarHeader = mvarSmartPanel.CPHeaders(0)
             fCheck = mvarHeader.Tag Is Nothing
             If fCheck Then
                 Exit Sub
