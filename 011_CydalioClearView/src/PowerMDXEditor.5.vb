@@ -43,8 +43,7 @@ Partial Public Class PowerMDXEditor
 
         If aType IsNot Nothing AndAlso aType.IsInterface Then
 
-            Dim Query As IQuery = CType(SP.Controls(0), IQuery)
-            Query.CancelQuery()
+            CType(SP.Controls(0), IQuery).CancelQuery()
 
 
         End If

@@ -35,11 +35,10 @@ Partial Public Class PowerPanels
                         Dim Ext As String = FI.Extension
                         If Ext = ".Cydalio" Then
                             Dim MySolution As Solutions.SolutionFile = Nothing
-                            Dim mS As List(Of Solutions.Solution) = SolutionSource.SolutionClient.Solutions
                             ' Only the first loaded solution is searched for the file. An empty
                             ' solution list throws here, and the outer Catch then stops the
                             ' remaining files without any message.
-                            MySolution = mS(0).GetExternalSolutionFile(MyFile)
+                            MySolution = SolutionSource.SolutionClient.Solutions(0).GetExternalSolutionFile(MyFile)
                             If MySolution IsNot Nothing Then
                                 SolutionSource.ExecuteExternalReport(MySolution)
                             End If
