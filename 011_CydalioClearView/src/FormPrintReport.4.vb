@@ -42,13 +42,13 @@ Partial Public Class FormPrintReport
             Case MyRibbobItem Is ctlRefresh OrElse MyRibbobItem Is ctlRefresh2
                 Me.ppMain.RefreshPreview()
             Case MyRibbobItem Is ctlFitToPage
-                Me.ppMain.ZoomMode = CType(3, ZoomModeEnum)
+                Me.ppMain.ZoomMode = ZoomModeEnum.WholePage
             ' Catches any item inside the zoom menu. It must stay below the cases for named
             ' items, because an earlier match wins.
             Case MyRibbobItem.Parent Is ctlZoomMenu
                 Select Case True
                     Case MyRibbobItem Is ctlFitToPage
-                        Me.ppMain.ZoomMode = CType(3, ZoomModeEnum)
+                        Me.ppMain.ZoomMode = ZoomModeEnum.WholePage
                     ' ZoomFactor is a ratio of actual size, so 0.1 shows the page at 10% and
                     ' 10.0 at 1000%.
                     Case MyRibbobItem Is ctlZoom10
@@ -73,29 +73,29 @@ Partial Public Class FormPrintReport
             Case MyRibbobItem Is ctlPrintLayoutSingle
                 ' The layout changes are grouped inside one LayoutSection, which is disposed
                 ' at End Using.
-                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, CType(524287, HistorySavedActionsEnum))
+                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, HistorySavedActionsEnum.All)
                     Me.ppMain.FixedLayout = True
-                    Me.ppMain.PageLayout = CType(0, PageLayoutEnum)
+                    Me.ppMain.PageLayout = PageLayoutEnum.SinglePage
                     Me.ppMain.PageColumns = 1
                     Me.ppMain.PageRows = 1
-                    Me.ppMain.ZoomMode = CType(3, ZoomModeEnum)
+                    Me.ppMain.ZoomMode = ZoomModeEnum.WholePage
                 End Using
             Case MyRibbobItem Is ctlTwoPages
-                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, CType(524287, HistorySavedActionsEnum))
+                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, HistorySavedActionsEnum.All)
                     Me.ppMain.FixedLayout = True
                     Me.ppMain.PageLayout = CType(2, PageLayoutEnum)
                     Me.ppMain.PageColumns = 2
                     Me.ppMain.PageRows = 1
                 End Using
             Case MyRibbobItem Is ctlFourPages
-                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, CType(524287, HistorySavedActionsEnum))
+                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, HistorySavedActionsEnum.All)
                     Me.ppMain.FixedLayout = True
                     Me.ppMain.PageLayout = CType(2, PageLayoutEnum)
                     Me.ppMain.PageColumns = 2
                     Me.ppMain.PageRows = 2
                 End Using
             Case MyRibbobItem Is ctlEightPages
-                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, CType(524287, HistorySavedActionsEnum))
+                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, HistorySavedActionsEnum.All)
                     Me.ppMain.FixedLayout = True
                     Me.ppMain.PageLayout = CType(2, PageLayoutEnum)
                     Me.ppMain.PageColumns = 4
@@ -103,7 +103,7 @@ Partial Public Class FormPrintReport
                 End Using
             ' Shows four columns by three rows, giving 4 × 3 = 12 pages at once.
             Case MyRibbobItem Is ctlTwelvePages
-                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, CType(524287, HistorySavedActionsEnum))
+                Using layoutAction As New C1PreviewPane.LayoutSection(Me.ppMain, HistorySavedActionsEnum.All)
                     Me.ppMain.FixedLayout = True
                     Me.ppMain.PageLayout = CType(2, PageLayoutEnum)
                     Me.ppMain.PageColumns = 4

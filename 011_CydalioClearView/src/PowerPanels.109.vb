@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
         Else
             ' The tag gave no style, so fall back to style 0. The label's Tag records the style
             ' actually applied, and SelectedStyle reads it back later.
-            Me.RSBPivotStyle.Tag = CType(0, PivotTableStyles)
+            Me.RSBPivotStyle.Tag = PivotTableStyles.None
             oneStyle = pvObj.GetSelectedStyle(Me.RSBPivotStyle.Tag)
             strPivotStyle = pvObj.GetSelectedStyleName(Me.RSBPivotStyle.Tag)
         End If

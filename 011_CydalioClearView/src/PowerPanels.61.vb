@@ -226,7 +226,7 @@ Partial Public Class PowerPanels
                                                             imgAlign.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
                                                             imgAlign.KeepAspectRatio = True
                                                             segDocument.PageLayouts.Default.PageSettings.Landscape = True
-                                                            segDocument.DefaultUnit = CType(5, C1.C1Preview.UnitTypeEnum)
+                                                            segDocument.DefaultUnit = C1.C1Preview.UnitTypeEnum.Mm
                                                             segDocument.StartDoc()
                                                             segDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
                                                             segDocument.EndDoc()

@@ -50,7 +50,7 @@ Partial Public Class PowerPanels
 
                 m_printDoc.Attributes.RecordInfo.Enabled = True
 
-                m_printDoc.Body.UnitType = CType(5, C1.C1Preview.UnitTypeEnum)
+                m_printDoc.Body.UnitType = C1.C1Preview.UnitTypeEnum.Mm
                 ' Clearing first leaves the captured image as the only body content.
                 m_printDoc.Body.Clear()
                 m_printDoc.Body.Pictures.Add(imgLogo, "100%", "100%", imgAlignment)
