@@ -101,7 +101,7 @@ Namespace Win.OLAP
                 Next
             End If
 
-            GetPivotShowModeString = CType(0, PivotShowMode)
+            GetPivotShowModeString = PivotShowMode.Default
 
         End Function
 

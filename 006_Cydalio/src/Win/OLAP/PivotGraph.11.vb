@@ -95,7 +95,7 @@ Partial Public MustInherit Class PivotGraph
         mvarSheetType.Direction = myDirection
         mvarSheetType.Type = ReportSheetTypeEnum.DashBoard
         mvarGroupType0 = New ReportGroupType("Group 1")
-        mvarPanelType0 = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 1", CType(0, QueryUsageMode))
+        mvarPanelType0 = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 1", QueryUsageMode.Pivot)
         ' The interface is looked up by its full name on the owner's runtime type. If the owner
         ' implements IQuery, the first panel takes its query type and usage mode and refers to the
         ' owner as its query.
@@ -117,7 +117,7 @@ Partial Public MustInherit Class PivotGraph
                 mvarPanelType0.PanelID = CType(mvarOwner, RankTrendTable).PanelID
         End Select
         mvarGroupType = New ReportGroupType("Group 2")
-        mvarPanelType = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 2", CType(0, QueryUsageMode))
+        mvarPanelType = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 2", QueryUsageMode.Pivot)
         ' The graph query is prepared with the ID of the second panel. The first panel describes
         ' the owner, and the second describes this graph.
         Me.PreparePivotGraphQuery(mvarPanelType.PanelID)
@@ -212,7 +212,7 @@ Partial Public MustInherit Class PivotGraph
     Public ReadOnly Property QueryType() As Solutions.QueryTypeEnum Implements Solutions.IQuery.QueryType
         Get
             ' This is a fixed value and does not depend on the state of the control.
-            Return CType(4, QueryTypeEnum)
+            Return QueryTypeEnum.MDXGraph
         End Get
     End Property
 

@@ -30,7 +30,7 @@ Partial Public MustInherit Class PivotTable
 
         ' -2 means "not on either axis". PrepareHierarchies only acts on 0 and 1, so any other
         ' value leaves the caller's collection untouched.
-        tRequestedAxisID = CType(-2, PivotAxisIndex)
+        tRequestedAxisID = PivotAxisIndex.AxisIndexUndefined
 
         'Without a member or its hierarchy there is no axis to find
         If MyMember Is Nothing OrElse MyMember.Hierarchy Is Nothing Then Return tRequestedAxisID
