@@ -39,7 +39,7 @@ Partial Public Class AdomdPivotTable
                     Return
                 End If
                 myHeaderDataBar = CType(myHeaderCell, PivotDataBar)
-                If (myHeaderDataBar.DisplayType = CType(1, IconSetAppliesEnum)) Then
+                If (myHeaderDataBar.DisplayType = IconSetAppliesEnum.ISA_Series) Then
                     myHeaderValue = CType(myHeaderDataBar.DataBars(e.Col), DataBar)
                     If (myHeaderValue IsNot Nothing) Then
                         myMax = myHeaderValue.Max
@@ -70,7 +70,7 @@ Partial Public Class AdomdPivotTable
                             End If
                         End If
                     End If
-                ElseIf (myHeaderDataBar.DisplayType = CType(2, IconSetAppliesEnum)) Then
+                ElseIf (myHeaderDataBar.DisplayType = IconSetAppliesEnum.ISA_Set) Then
                     ' This display type scales against the maximum over all DataBarValues, not the
                     ' per-column DataBar.
                     myPropertyMax = myHeaderDataBar.DataBarValues.Max
@@ -99,7 +99,7 @@ Partial Public Class AdomdPivotTable
                     Return
                 End If
                 myPropertyMember = CType(myPropertyCell, PivotDataBar)
-                If (myPropertyMember.DisplayType = CType(1, IconSetAppliesEnum)) Then
+                If (myPropertyMember.DisplayType = IconSetAppliesEnum.ISA_Series) Then
                     ' On this axis the DataBars entry is looked up by row. The width still scales
                     ' with the column.
                     myPropertyValueDataBar = CType(myPropertyMember.DataBars(e.Row), DataBar)
@@ -121,7 +121,7 @@ Partial Public Class AdomdPivotTable
                             End If
                         End If
                     End If
-                ElseIf (myPropertyMember.DisplayType = CType(2, IconSetAppliesEnum)) Then
+                ElseIf (myPropertyMember.DisplayType = IconSetAppliesEnum.ISA_Set) Then
                     myDataTotalMax = myPropertyMember.DataBarValues.Max
                     If (myDataTotalMax <> 0) Then
                         myDataCell = Item(e.Row, e.Col)
