@@ -45,4 +45,15 @@ Public Class ObjectModelTests
         Assert.Equal({"2024"}, YearLevel.Cube.Members(Conditions).Cast(Of Member)().Select(Function(m) m.Caption).ToArray())
     End Sub
 
+    ' A snapshot cell holds the updated value and, as StaticCell2, the current one; each sign
+    ' compares the two.
+    Private Shared Function SnapshotCell() As Cydalio.Olap.Data.StaticCell
+        Return New Cydalio.Olap.Data.StaticCell() With {.DT = System.Data.DbType.Double, .CV = 15.0, .StaticCell2 = New Cydalio.Olap.Data.StaticCell() With {.DT = System.Data.DbType.Double, .CV = 20.0}}
+    End Function
+
+    <Fact>
+    Public Sub ASnapshotCellBelowTheCurrentValueHasADifferenceSignOfOne()
+        Assert.Equal(1, SnapshotCell().GetDifferenceSign())
+    End Sub
+
 End Class

@@ -16,18 +16,18 @@ Partial Public Class StaticCell
         Dim Sign As Integer
 
 
-        If CType(Me, StaticCell) Is Nothing Then
+        If StaticCell2 Is Nothing Then
             Sign = 0
 
-        ElseIf CV IsNot Nothing AndAlso CType(Me, StaticCell).CV IsNot Nothing Then
+        ElseIf CV IsNot Nothing AndAlso StaticCell2.CV IsNot Nothing Then
 
             If DT = System.Data.DbType.Double Then
 
                 ' CV must convert to the type named by DT. Otherwise the conversion throws instead
                 ' of returning 0.
-                If CDbl(CV) < CDbl(CType(Me, StaticCell).CV) Then
+                If CDbl(CV) < CDbl(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CDbl(CV) > CDbl(CType(Me, StaticCell).CV) Then
+                ElseIf CDbl(CV) > CDbl(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -35,9 +35,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.Decimal Then
 
-                If CDec(CV) < CDec(CType(Me, StaticCell).CV) Then
+                If CDec(CV) < CDec(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CDec(CV) > CDec(CType(Me, StaticCell).CV) Then
+                ElseIf CDec(CV) > CDec(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -46,9 +46,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.Single Then
 
-                If CSng(CV) < CSng(CType(Me, StaticCell).CV) Then
+                If CSng(CV) < CSng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CSng(CV) > CSng(CType(Me, StaticCell).CV) Then
+                ElseIf CSng(CV) > CSng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -58,9 +58,9 @@ Partial Public Class StaticCell
             ElseIf DT = System.Data.DbType.Int16 Then
 
                 ' Int16 values are widened to Long so that both sides compare in one type.
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CLng(CV) < CLng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CLng(CV) > CLng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -69,9 +69,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.Int32 Then
 
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CLng(CV) < CLng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CLng(CV) > CLng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -80,9 +80,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.Int64 Then
 
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CLng(CV) < CLng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CLng(CV) > CLng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -91,9 +91,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.UInt16 Then
 
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CLng(CV) < CLng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CLng(CV) > CLng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -102,9 +102,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.UInt32 Then
 
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CLng(CV) < CLng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CLng(CV) > CLng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -113,9 +113,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.UInt64 Then
 
-                If CULng(CV) < CULng(CType(Me, StaticCell).CV) Then
+                If CULng(CV) < CULng(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CULng(CV) > CULng(CType(Me, StaticCell).CV) Then
+                ElseIf CULng(CV) > CULng(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -124,9 +124,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.Byte Then
 
-                If CByte(CV) < CByte(CType(Me, StaticCell).CV) Then
+                If CByte(CV) < CByte(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CByte(CV) > CByte(CType(Me, StaticCell).CV) Then
+                ElseIf CByte(CV) > CByte(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
@@ -135,9 +135,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.SByte Then
 
-                If CSByte(CV) < CSByte(CType(Me, StaticCell).CV) Then
+                If CSByte(CV) < CSByte(StaticCell2.CV) Then
                     Sign = 1
-                ElseIf CSByte(CV) > CSByte(CType(Me, StaticCell).CV) Then
+                ElseIf CSByte(CV) > CSByte(StaticCell2.CV) Then
                     Sign = -1
                 Else
                     Sign = 0
