@@ -56,4 +56,9 @@ Public Class ObjectModelTests
         Assert.Equal(1, SnapshotCell().GetDifferenceSign())
     End Sub
 
+    <Fact>
+    Public Sub ASnapshotCellsMarkupSignComparesTheCurrentValueWithItsOwn()
+        Assert.Equal(1, SnapshotCell().MarkupSign())
+    End Sub
+
 End Class

@@ -18,8 +18,8 @@ Namespace Olap.Data
             If CV IsNot Nothing Then
                 baseValue = CV
             End If
-            If CType(MemberwiseClone(), StaticCell).CV IsNot Nothing Then
-                markupValue = CType(MemberwiseClone(), StaticCell).CV
+            If StaticCell2.CV IsNot Nothing Then
+                markupValue = StaticCell2.CV
             End If
             ' Select Case True runs only the first Case whose condition is True.
             Select Case True
