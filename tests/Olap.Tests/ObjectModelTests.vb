@@ -61,4 +61,10 @@ Public Class ObjectModelTests
         Assert.Equal(1, SnapshotCell().MarkupSign())
     End Sub
 
+    <Fact>
+    Public Sub ASnapshotCellsOtherSignsCompareTheCurrentValueWithItsOwn()
+        Dim MyCell As Cydalio.Olap.Data.StaticCell = SnapshotCell()
+        Assert.Equal({1, -1, 1, 1}, {MyCell.DifferenceSign(), MyCell.UpdatedOverCurrentSign(), MyCell.DifferencePercentSign(), MyCell.RatioSign()})
+    End Sub
+
 End Class

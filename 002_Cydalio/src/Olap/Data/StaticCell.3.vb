@@ -16,7 +16,7 @@ Namespace Olap.Data
             Dim o As Object = Nothing
             Dim nv As Object = Nothing
             If CV IsNot Nothing Then o = CV
-            If CType(Me, StaticCell).CV IsNot Nothing Then nv = CType(Me, StaticCell).CV
+            If StaticCell2.CV IsNot Nothing Then nv = StaticCell2.CV
 
             ' Select Case True runs the first Case whose condition holds; with no match, control
             ' falls through to Return 0.
@@ -110,7 +110,7 @@ Namespace Olap.Data
             Dim po As Object = Nothing
             Dim nv As Object = Nothing
             If CV IsNot Nothing Then po = CV
-            If CType(Me, StaticCell).CV IsNot Nothing Then nv = CType(Me, StaticCell).CV
+            If StaticCell2.CV IsNot Nothing Then nv = StaticCell2.CV
 
             Select Case True
                 '================================= DbType.Double =====================

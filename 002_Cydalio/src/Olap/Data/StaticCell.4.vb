@@ -21,8 +21,8 @@ Partial Public Class StaticCell
         If Not Me.CV Is Nothing Then
             v2 = Me.CV
         End If
-        If Not DirectCast(Me.MemberwiseClone(), StaticCell).CV Is Nothing Then
-            v1 = DirectCast(Me.MemberwiseClone(), StaticCell).CV
+        If Not Me.StaticCell2.CV Is Nothing Then
+            v1 = Me.StaticCell2.CV
         End If
 
         ' Each Case is tested in order and only the first true one runs; unlisted types fall

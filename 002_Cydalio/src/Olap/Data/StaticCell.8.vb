@@ -25,7 +25,7 @@ Partial Public Class StaticCell
         ' A missing value becomes zero of the column's type in each branch below, so it is neutral
         ' and never reaches a cast.
         If CV IsNot Nothing Then v2 = CV
-        If Me.CV IsNot Nothing Then v1 = Me.CV
+        If Me.StaticCell2.CV IsNot Nothing Then v1 = Me.StaticCell2.CV
 
         Select Case True
             Case DT = DbType.Double
