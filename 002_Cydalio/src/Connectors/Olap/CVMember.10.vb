@@ -173,7 +173,7 @@ Partial Public Class CVMember
                         If Not Me.SearchConditions Is Nothing Then
 
                             strFilterExpression = ""
-                            strFilterExpression = Me.SearchConditions.GetExpression(strExpression & ".CHILDREN")
+                            strFilterExpression = Me.SearchConditions.GetExpression(objMember.UniqueName & ".CHILDREN")
 
                             If Not String.IsNullOrEmpty(strFilterExpression) Then
                                 strExpression = strFilterExpression
@@ -188,7 +188,7 @@ Partial Public Class CVMember
                         If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
 
                             objSearchConditions = CType(Me.SearchConditions, SearchConditions)
-                            strConditionExpression = objSearchConditions.GetDescendants(strExpression & ".CHILDREN", False)
+                            strConditionExpression = objSearchConditions.GetDescendants(objMember.UniqueName & ".CHILDREN", False)
 
                             If Not String.IsNullOrEmpty(strConditionExpression) Then
                                 strExpression = strConditionExpression
