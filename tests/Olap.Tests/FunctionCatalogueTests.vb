@@ -23,6 +23,17 @@ Public Class FunctionCatalogueTests
     End Sub
 
     <Fact>
+    Public Sub YearStartFunctionShowsItsOwnDescriptionSyntaxAndExample()
+        Dim Client As New DAXFunctionsClient
+        Client.Init()
+        Dim TimeGroup As PivotQueryFunctionGroup = Client.PivotQueryFunctionGroups.Find(Function(Group) Group.DisplayName = "Time Intelligence Functions ")
+        Dim YearStart As PivotQueryFunction = TimeGroup.PivotQueryFunctions.Find(Function(Item) Item.Name = "STARTOFYEAR")
+        Assert.Contains("first date of the year", YearStart.Description)
+        Assert.StartsWith("STARTOFYEAR(", YearStart.Syntax)
+        Assert.Equal("=STARTOFYEAR(DateTime[DateKey])", YearStart.Example)
+    End Sub
+
+    <Fact>
     Public Sub MdxClientListsItsGroupsWithTheSyntaxOfEachFunction()
         Dim Client As New PivotQueryFunctionClient
         Dim Names As List(Of String) = Client.PivotQueryFunctionGroups.ConvertAll(Function(Group) Group.DisplayName)

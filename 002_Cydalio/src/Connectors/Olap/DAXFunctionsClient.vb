@@ -348,10 +348,10 @@ Partial Public Class DAXFunctionsClient
         PivotQueryFunctionObject = New PivotQueryFunction(PivotQueryFunctionGroupObject, FuntionTypeEnum.Server)
         PivotQueryFunctionObject.Name = "STARTOFYEAR"
         PivotQueryFunctionObject.DisplayName = "STARTOFYEAR"
-        PivotQueryFunctionObject.Description = "Returns the first date of the quarter in the current context for the specified column of dates."
-        PivotQueryFunctionObject.Syntax = "STARTOFQUARTER(«dates»)"
+        PivotQueryFunctionObject.Description = "Returns the first date of the year in the current context for the specified column of dates."
+        PivotQueryFunctionObject.Syntax = "STARTOFYEAR(«dates» [,«year_end_date»])"
         PivotQueryFunctionObject.Comment = ""
-        PivotQueryFunctionObject.Example = "=STARTOFQUARTER(DateTime[DateKey])"
+        PivotQueryFunctionObject.Example = "=STARTOFYEAR(DateTime[DateKey])"
         PivotQueryFunctionGroupObject.PivotQueryFunctions.Add(PivotQueryFunctionObject)
 
         PivotQueryFunctionObject = New PivotQueryFunction(PivotQueryFunctionGroupObject, FuntionTypeEnum.Server)
