@@ -67,4 +67,12 @@ Public Class ObjectModelTests
         Assert.Equal({1, -1, 1, 1}, {MyCell.DifferenceSign(), MyCell.UpdatedOverCurrentSign(), MyCell.DifferencePercentSign(), MyCell.RatioSign()})
     End Sub
 
+    ' A search with no condition type but a count takes that many members, with no Filter.
+    <Fact>
+    Public Sub ASearchWithoutAConditionTypeTakesTheFirstMembersUpToItsCount()
+        Dim YearLevel As Level = SalesCube().Dimensions("[Date]").Hierarchies(0).Levels.Cast(Of Level)().Single(Function(l) l.Caption = "Year")
+        Dim Conditions As New SearchConditions From {New SearchCondition(YearLevel, SearchOperatorTypeEnum.OperatorNone, SearchConditionTypeEnum.Unlimited, "", 1)}
+        Assert.Equal(1, YearLevel.Cube.Members(Conditions).Count)
+    End Sub
+
 End Class

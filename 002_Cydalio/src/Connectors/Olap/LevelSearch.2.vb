@@ -244,8 +244,8 @@ Partial Public Class LevelSearch
 
             If Not _AllConditionsUnlimited Then
                 _SearchMdx &= ")" & vbNewLine
+                _SearchMdx &= "," & vbNewLine
             End If
-            _SearchMdx &= "," & vbNewLine
             _SearchMdx &= _TopCount.ToString & vbNewLine
             _SearchMdx &= ")" & vbNewLine
 

@@ -250,9 +250,9 @@ Partial Public Class LevelSearch
             ValueExists = Not fUnlimited
             If ValueExists Then
                 j &= ")" & vbCrLf
+                j &= "," & vbCrLf
             End If
 
-            j &= "," & vbCrLf
             j &= Resolution.ToString & vbCrLf
             j &= ")" & vbCrLf
 

@@ -363,7 +363,7 @@ Namespace Connectors.Olap
                     If FilterItems Then
                         MdxStatement = MdxStatement & "," & vbCrLf
                     End If
-                Else
+                ElseIf Not IncludeAll Then
                     MdxStatement = MdxStatement & "," & vbCrLf
                 End If
 

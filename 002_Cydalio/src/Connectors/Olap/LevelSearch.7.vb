@@ -435,7 +435,7 @@ Partial Public Class LevelSearch
 
                 If hasEqualCondition Then
                     If hasPositiveRelattiveCondition Then myMdx += "," & vbNewLine
-                Else
+                ElseIf Not existPointer Then
                     myMdx += "," & vbNewLine
                 End If
 
