@@ -75,4 +75,17 @@ Public Class ObjectModelTests
         Assert.Equal(1, YearLevel.Cube.Members(Conditions).Count)
     End Sub
 
+    ' A cell comment read back from the XML it wrote keeps the members it was made for.
+    <Fact>
+    Public Sub ACellCommentReadBackFromItsXmlKeepsItsMembers()
+        Dim MyComment As New Cydalio.Olap.Data.PivotCellComment(2, 1, "[Measures].[Sales Amount]", Nothing)
+        MyComment.Members.Add("[Date].[2024]")
+        MyComment.Members.Add("[Store].[France]")
+        Dim MyDocument As New System.Xml.XmlDocument()
+        MyDocument.LoadXml(MyComment.BuildString())
+        Dim MyRead As New Cydalio.Olap.Data.PivotCellComment()
+        Assert.True(MyRead.ParserXMLNode(MyDocument.DocumentElement))
+        Assert.Equal({"[Date].[2024]", "[Store].[France]"}, MyRead.Members.ToArray())
+    End Sub
+
 End Class

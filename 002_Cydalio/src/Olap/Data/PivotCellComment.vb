@@ -108,8 +108,8 @@ Public Class PivotCellComment
 
 	''' <summary>
 	''' Row and Col are required: if either is missing or empty the method returns False. A
-	''' non-integer value makes XmlConvert throw, which also returns False. Comments and
-	''' PivotMeasure are optional, and an empty one keeps the current value.
+	''' non-integer value makes XmlConvert throw, which also returns False. Comments,
+	''' PivotMeasure and Members are optional, and an empty one keeps the current value.
 	''' </summary>
 	Public Function ParserXMLNode(MySourceNode As System.Xml.XmlNode) As [Boolean]
 		Try
@@ -148,6 +148,14 @@ Public Class PivotCellComment
 				If Not [String].IsNullOrEmpty(node.InnerText) Then
 					mvarPivotMeasure = node.InnerText
 				End If
+			End If
+
+			' Members come back from the text BuildString joined with "|"; empty pieces are skipped.
+			node = MySourceNode.SelectSingleNode("Members")
+			If node IsNot Nothing Then
+				For Each member As [String] In node.InnerText.Split("|"c)
+					If Not [String].IsNullOrEmpty(member) Then Me.Members.Add(member)
+				Next
 			End If
 		Catch ex As Exception
 			Return False
