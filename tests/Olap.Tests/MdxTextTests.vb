@@ -59,6 +59,17 @@ Public Class MdxTextTests
         Assert.Equal("TopCount|(|{|[Date].[Year].MEMBERS ,|[Date].[2024]||},|10, |[Measures].[Sales]|)|", Set1.GetHeirarchyCommandWithFunction())
     End Sub
 
+    ' A drilldown that takes out the children outside or between two values closes its Filter.
+    <Fact>
+    Public Sub DrilldownExcept_ClosesTheChildrenFilterOfAnOutsideOrBetweenCondition()
+        For Each MyOperator As Cydalio.Connectors.Olap.CVFunctionOperator In {Cydalio.Connectors.Olap.CVFunctionOperator.OperatorOutside, Cydalio.Connectors.Olap.CVFunctionOperator.OperatorBetween}
+            Dim MyParent As New Cydalio.Olap.Data.PivotMember("[Date].[2024]", "2024", Cydalio.Olap.Data.PivotAxisIndex.Rows, Nothing)
+            MyParent.Tag = New ParserFunction With {.FunctionParameters = New ParserFunctionParameters From {New ParserFunctionParameter With {.Expression = "[Measures].[Sales]", .[Operator] = MyOperator, .ValueExpression = "10", .ValueExpression2 = "20"}}}
+            Dim MyMdx As String = New ParserFunction With {.FunctionName = "DrilldownMemberFilterExcept", .Tag = MyParent}.GetFunctionMdx("{[Date].[Year].MEMBERS}")
+            Assert.Equal(MyMdx.Split("("c).Length, MyMdx.Split(")"c).Length)
+        Next
+    End Sub
+
     ' A typed query's slicer ends where its CELL PROPERTIES clause begins.
     <Fact>
     Public Sub PivotData_SplitsATypedQueryIntoItsFromWhereAndCellPropertiesClauses()

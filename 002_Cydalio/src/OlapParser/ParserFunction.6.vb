@@ -96,6 +96,7 @@ Partial Public Class ParserFunction
                                 OutsideCondition = OutsideCondition & ChildrenFunction.FunctionParameters(0).ValueExpression2 & "|"
                                 OutsideCondition &= ")|"
                                 FilterString &= OutsideCondition
+                                FilterString &= ")|"
                                 ExceptString &= "(|"
                                 ExceptString = ExceptString & DrilldownString & "|"
                                 ExceptString &= ",|"
@@ -116,6 +117,7 @@ Partial Public Class ParserFunction
                                 BetweenCondition = BetweenCondition & ChildrenFunction.FunctionParameters(0).ValueExpression2 & "|"
                                 BetweenCondition &= ")|"
                                 FilterString &= BetweenCondition
+                                FilterString &= ")|"
                                 ExceptString &= "(|"
                                 ExceptString = ExceptString & DrilldownString & "|"
                                 ExceptString &= ",|"
