@@ -23,14 +23,15 @@ Public Class FunctionCatalogueTests
     End Sub
 
     <Fact>
-    Public Sub YearStartFunctionShowsItsOwnDescriptionSyntaxAndExample()
+    Public Sub YearStartAndFormatShowTheirOwnTextNotAnotherFunctions()
         Dim Client As New DAXFunctionsClient
         Client.Init()
-        Dim TimeGroup As PivotQueryFunctionGroup = Client.PivotQueryFunctionGroups.Find(Function(Group) Group.DisplayName = "Time Intelligence Functions ")
-        Dim YearStart As PivotQueryFunction = TimeGroup.PivotQueryFunctions.Find(Function(Item) Item.Name = "STARTOFYEAR")
+        Dim Functions As List(Of PivotQueryFunction) = Client.PivotQueryFunctionGroups.SelectMany(Function(Group) Group.PivotQueryFunctions).ToList()
+        Dim YearStart As PivotQueryFunction = Functions.Find(Function(Item) Item.Name = "STARTOFYEAR")
         Assert.Contains("first date of the year", YearStart.Description)
         Assert.StartsWith("STARTOFYEAR(", YearStart.Syntax)
         Assert.Equal("=STARTOFYEAR(DateTime[DateKey])", YearStart.Example)
+        Assert.StartsWith("=FORMAT(", Functions.Find(Function(Item) Item.Name = "FORMAT").Example)
     End Sub
 
     <Fact>

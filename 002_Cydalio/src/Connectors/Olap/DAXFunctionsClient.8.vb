@@ -93,7 +93,7 @@ Partial Public Class DAXFunctionsClient
         mvarPivotQueryFunction.Description = "Converts a value to text according to the specified format."
         mvarPivotQueryFunction.Syntax = "FORMAT(«value»,«format_string»)"
         mvarPivotQueryFunction.Comment = ""
-        mvarPivotQueryFunction.Example = "=REPT([MyText],[MyNumber])"
+        mvarPivotQueryFunction.Example = "=FORMAT(12345.67,""General Number"")"
         mvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(mvarPivotQueryFunction)
 
         'LEFT
