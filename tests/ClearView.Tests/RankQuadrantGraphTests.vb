@@ -50,6 +50,12 @@ Public Class RankQuadrantGraphTests
         Wait()
         Dim MyX As Single() = MyGraph.RSMembers.OrderBy(Function(m) m.RelativeRank).Select(Function(m) m.Bounds.X).ToArray()
         Assert.Equal(MyX.OrderByDescending(Function(x) x).Distinct(), MyX)
+
+        ' A mouse press on the graph (OnMeMouseDown) makes its panel the active one and leaves both in place.
+        GetType(RankQuadrantGraph).GetMethod("OnMeMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyGraph, {MyGraph, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+        Assert.False(MyPanel.IsDisposed)
+        Assert.False(MyGraph.IsDisposed)
+        Assert.Same(MyGraph, MyPanel.Controls(0))
     End Sub
 
 End Class

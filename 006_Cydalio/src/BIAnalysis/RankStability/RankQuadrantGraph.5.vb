@@ -106,8 +106,8 @@ Partial Public Class RankQuadrantGraph
 
         If OK = True Then
             WhatToMove = CType(Me.Parent, SmartPanel)
-            ' Disposing the parent panel also disposes its child controls, including this graph.
-            WhatToMove.Dispose()
+            ' A press on the graph makes its hosting panel the active one.
+            WhatToMove.Focus()
         End If
 
     End Sub
