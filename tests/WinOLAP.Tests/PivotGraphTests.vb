@@ -42,6 +42,10 @@ Public Class PivotGraphTests
             Assert.Equal(-41212.0, CDbl(MyGraph.ChartGroups(0).ChartData.SeriesList(1).Y(0)))
             Assert.Equal(0.0, MyGraph.AxisY.Max)
             Assert.True(MyGraph.AxisY.Min <= -53959.0)
+
+            ' The graph's own reading of the highest cell (FindAxisYMaxValue) tops at zero too, not below -41212.
+            GetType(Cydalio.Win.OLAP.PivotGraph).GetMethod("FindAxisYMaxValue", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyGraph, Nothing)
+            Assert.Equal(0.0, MyGraph.PivotGraphData.MaxY)
         End Using
     End Sub
 

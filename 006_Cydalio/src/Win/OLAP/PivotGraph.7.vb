@@ -91,14 +91,14 @@ Namespace Win.OLAP
                             ldbl_i = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i))
                         End If
                     Next
-                    ' Stores the column's lowest and highest cell; a column with no rows keeps 0
-                    ' for both.
+                    ' Stores the column's lowest cell and its highest cell, or 0 when that is below
+                    ' zero; a column with no rows keeps 0 for both.
                     For li_row_i = Me.PivotGraphData.Data.GetLowerBound(0) To Me.PivotGraphData.Data.GetUpperBound(0)
                         If ldbl_j = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
                             ldblAxMin(li_col_i - 1) = ldbl_j
                         End If
                         If ldbl_i = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
-                            ldblAx(li_col_i - 1) = ldbl_i
+                            ldblAx(li_col_i - 1) = System.Math.Max(0, ldbl_i)
                         End If
                     Next
                 Next
@@ -116,7 +116,7 @@ Namespace Win.OLAP
                     End If
                 Next
 
-                ' Highest single cell plus 10%, e.g. 200 gives 220.
+                ' Highest single cell plus 10%, e.g. 200 gives 220; with no cell above zero this is 0.
                 Me.PivotGraphData.MaxY = ldbl_i * 1.1
 
                 ' With no negative cell the axis starts at zero.
