@@ -319,7 +319,10 @@ Public Class SAData
                 myPivotParser = Cydalio.OlapParser.Parser.CreateInstance(Cydalio.Olap.Data.PivotAxisIndex.Segmentation, Me.FilterData, True)
                 myPivotParser.PrepareWhereMdx(True)
                 myWhereMdx = myPivotParser.SelectMdx
-                myWithMdx = myPivotParser.GetFilterWithCommand
+                If myWithMdx <> "" Then
+                    myWithMdx = myWithMdx & "|"
+                End If
+                myWithMdx = myWithMdx & myPivotParser.GetFilterWithCommand
 
                 If Not String.IsNullOrEmpty(myWhereMdx) Then
                     mvarWhereClause = myWhereMdx
