@@ -135,8 +135,7 @@ Partial Public Class AdomdPivotTable
                 Return myAxisIndex
             End If
             If Me.Layout.Axes.Count > 0 Then
-                ' If axis 0 has no hierarchies, the method returns None here and never checks axis
-                ' 1.
+                ' If axis 0 has no hierarchies, the search goes on to axis 1.
                 If Me.Layout.Axes (0).Hierarchies.Count > 0 Then
                     myCube = Me.Cube
                     ' The member is matched by its parent hierarchy's unique name, not by the
@@ -144,15 +143,13 @@ Partial Public Class AdomdPivotTable
                     If Not Me.Layout.Axes (0).Hierarchies (AdomdHelper.GetParentHeirarchyUniqueName (myCube, MyAdomdMember)) Is Nothing Then
                         Return 0
                     End If
-                Else
-                    Return myAxisIndex
                 End If
             Else
                 Return myAxisIndex
             End If
         End If
 
-        ' This is reached only when axis 0 exists, has hierarchies and lacks the name.
+        ' This is reached only when axis 0 exists and lacks the name.
         If myAxisIndex = PivotAxisIndex.None Then
             If Me.Layout.Axes Is Nothing Then
                 Return myAxisIndex
@@ -175,7 +172,7 @@ Partial Public Class AdomdPivotTable
     End Function
     ''' <summary>
     ''' Same search as the Member overload, but it uses the hierarchy's own unique name. Axis 0 is
-    ''' checked first, and an empty axis 0 ends the search with None.
+    ''' checked first, and an empty axis 0 goes on to axis 1.
     ''' </summary>
     Private Function GetTableAxisIndex(ByRef MyHierarchy As Cydalio.Connectors.Olap.Hierarchy) As PivotAxisIndex
         Dim myAxisIndex As PivotAxisIndex = PivotAxisIndex.None
@@ -189,8 +186,6 @@ Partial Public Class AdomdPivotTable
                     If Not Me.Layout.Axes (0).Hierarchies (MyHierarchy.UniqueName) Is Nothing Then
                         Return 0
                     End If
-                Else
-                    Return myAxisIndex
                 End If
             Else
                 Return myAxisIndex

@@ -24,11 +24,9 @@ Partial Public Class AdomdPivotTable
             If Me.PivotData.Axes.Count <= 0 Then
                 Return MyTableAxis
             End If
-            If Me.PivotData.Axes(0).Hierarchies.Count <= 0 Then
-                Return MyTableAxis
-            End If
-            ' Axis 0 is searched first, so a hierarchy found on both axes reports Column.
-            If Not Me.PivotData.Axes(0).Hierarchies.Find(AdomdHelper.GetParentHeirarchyUniqueName(Me.CMGetCube, MyAdomdMember)) Is Nothing Then
+            ' Axis 0 is searched first, so a hierarchy found on both axes reports Column; an empty
+            ' axis 0 goes on to axis 1.
+            If Me.PivotData.Axes(0).Hierarchies.Count > 0 AndAlso Not Me.PivotData.Axes(0).Hierarchies.Find(AdomdHelper.GetParentHeirarchyUniqueName(Me.CMGetCube, MyAdomdMember)) Is Nothing Then
                 Return PivotAxisIndex.Column
             End If
         End If
@@ -68,10 +66,7 @@ Partial Public Class AdomdPivotTable
             If Me.PivotData.Axes.Count <= 0 Then
                 Return MyTableAxis
             End If
-            If Me.PivotData.Axes(0).Hierarchies.Count <= 0 Then
-                Return MyTableAxis
-            End If
-            If Not Me.PivotData.Axes(0).Hierarchies.Find(MyHierarchy.UniqueName) Is Nothing Then
+            If Me.PivotData.Axes(0).Hierarchies.Count > 0 AndAlso Not Me.PivotData.Axes(0).Hierarchies.Find(MyHierarchy.UniqueName) Is Nothing Then
                 Return PivotAxisIndex.Column
             End If
         End If

@@ -29,4 +29,15 @@ Public Class CascadeHierarchiesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ARowMemberGivesTheRowsHierarchiesWhenTheColumnsHoldNone()
+        Using MySample As New SamplePivotTable("SELECT {} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
+            Dim MyTable As PivotTable = MySample.Table
+            Assert.Equal({0, 1}, {MyTable.PivotData.PivotAxes(0).PivotHierarchies.Count, MyTable.PivotData.PivotAxes(1).PivotHierarchies.Count})
+            Dim MyHierarchies As New DBHierarchies
+            MyTable.PrepareHierarchies(MyHierarchies, MyTable.Cube.MemberFromUniqueName("[Date].[Calendar].[Year].&[2023]"))
+            Assert.Equal({"[Date].[Calendar]"}, MyHierarchies.Cast(Of Hierarchy)().Select(Function(h) h.UniqueName).ToArray())
+        End Using
+    End Sub
+
 End Class

@@ -37,8 +37,7 @@ Partial Public MustInherit Class PivotTable
 
         'Look for the hierarchy on the columns
         If CInt(tRequestedAxisID) = -2 Then
-            If PivotData.PivotAxes Is Nothing OrElse PivotData.PivotAxes.Count <= 0 OrElse _
-                PivotData.PivotAxes(0).PivotHierarchies.Count <= 0 Then Return tRequestedAxisID
+            If PivotData.PivotAxes Is Nothing OrElse PivotData.PivotAxes.Count <= 0 Then Return tRequestedAxisID
 
             ' Hierarchies are matched by unique name. Columns are checked first, so a hierarchy
             ' found there is never looked up on the rows.
