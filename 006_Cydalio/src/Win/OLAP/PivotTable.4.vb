@@ -77,9 +77,9 @@ Partial Public MustInherit Class PivotTable
                     Exit Property
                 End If
 
-                ' The value passed in is not used here. The new state is read from the axis flag
-                ' after the change, so the saved setting always matches what the parser will use.
-                .ParserBuilder.RowParser.EnableDistinctMembers = Not .ParserBuilder.RowParser.EnableDistinctMembers
+                ' The new state is read from the axis flag after the change, so the saved setting
+                ' always matches what the parser will use.
+                .ParserBuilder.RowParser.EnableDistinctMembers = value
 
                 .PivotProperties.SetProperty("ShowDistinctMembersInRows", GetType(Boolean), .ParserBuilder.RowParser.EnableDistinctMembers)
 
@@ -142,7 +142,7 @@ Partial Public MustInherit Class PivotTable
 
                 ' The new state is taken from the column flag after the change and saved, so the
                 ' pivot and the parser agree.
-                .ParserBuilder.ColumnParser.EnableDistinctMembers = Not .ParserBuilder.ColumnParser.EnableDistinctMembers
+                .ParserBuilder.ColumnParser.EnableDistinctMembers = value
 
                 .PivotProperties.SetProperty("ShowDistinctMembersInColumns", GetType(Boolean), .ParserBuilder.ColumnParser.EnableDistinctMembers)
 
