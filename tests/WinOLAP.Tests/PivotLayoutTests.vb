@@ -41,4 +41,17 @@ Public Class PivotLayoutTests
         End Using
     End Sub
 
+    ''' <summary>Server formatting set on twice stays on in the query as in the setting saved.</summary>
+    <Fact>
+    Public Sub ServerFormattingTakesTheValueGivenTwice()
+        Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = MySample.Table
+            For MyPass As Integer = 1 To 2
+                MyTable.UseServerFormatting = True
+                SamplePivotTable.WaitForQuery(MyTable)
+            Next
+            Assert.Equal({True, True}, {MyTable.UseServerFormatting, MyTable.ParserBuilder.UseServerFormatting})
+        End Using
+    End Sub
+
 End Class

@@ -119,7 +119,7 @@ Partial Public MustInherit Class PivotTable
 
             If Not bolExecuteQuery Then Exit Property
 
-            Me.ParserBuilder.UseServerFormatting = Not Me.ParserBuilder.UseServerFormatting
+            Me.ParserBuilder.UseServerFormatting = value
 
             ' The setting is saved before the command is checked, so it persists even when no
             ' query runs.
