@@ -173,20 +173,17 @@ Namespace Win.OLAP
             End Try
 
 
-            ' The page axis uses the same guards as the row axis and also continues to the filter
-            ' block. It has no sort node.
+            ' The page axis leaves its block like the row axis, but without resetting the row and
+            ' column XML written above, and also continues to the filter block. It has no sort node.
             Try
                 Dim MyParser As Cydalio.OlapParser.Parser = Me.CurrentParser.Clone
                 If MyParser Is Nothing Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     Exit Try
                 End If
                 If MyParser.AllPageParserObjects Is Nothing Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     Exit Try
                 End If
                 If MyParser.AllPageParserObjects.Count <= 0 Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     Exit Try
                 End If
                 Dim MyAxisMember As XmlElement
@@ -227,17 +224,14 @@ Namespace Win.OLAP
             Try
                 Dim MyParser As Cydalio.OlapParser.Parser = Me.CurrentParser.Clone
                 If MyParser Is Nothing Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     ' The filter block is the last one, so Exit Sub here ends the method just as
-                    ' Exit Try would.
+                    ' Exit Try would, keeping the row and column XML written above.
                     Exit Sub
                 End If
                 If MyParser.AllFilterParserObjects Is Nothing Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     Exit Sub
                 End If
                 If MyParser.AllFilterParserObjects.Count <= 0 Then
-                    MyMdxQuery.ResetRowColumnXmlData()
                     Exit Sub
                 End If
                 Dim MyAxisMember As XmlElement
