@@ -114,12 +114,13 @@ Namespace Win.OLAP
                             For Each myPivotProperty As PivotProperty In PivotProperties
                                 CurrentChild = CType(AddChildElement(MyPivotQuery.XMLDoc, CType(Node, XmlElement), "Property"), XmlElement)
                                 If CurrentChild IsNot Nothing Then
-                                    ' Only the name is written. ParsePivotProperties skips any
-                                    ' Property without a non-empty Value, so an entry saved this
-                                    ' way is not read back.
-                                    Dim strContent As String = myPivotProperty.Name
+                                    ' The Name, Type and Value elements are written as
+                                    ' ParsePivotProperties reads them. It skips a Property without
+                                    ' a non-empty Value, so an entry with an empty value is not
+                                    ' read back.
+                                    Dim strContent As String = myPivotProperty.GetXMLString
                                     If Not String.IsNullOrEmpty(strContent) Then
-                                        SetElementContent(CurrentChild, strContent)
+                                        SetElementInnerXml(CurrentChild, strContent)
                                     End If
                                 End If
                             Next
@@ -145,9 +146,9 @@ Namespace Win.OLAP
                                     For Each myOriginalProperty In Me.OriginalQuery.PivotPropertyCollection
                                         CurrentChild = CType(AddChildElement(MyPivotQuery.XMLDoc, CType(mySerializedObject, XmlElement), "Property"), XmlElement)
                                         If Not CurrentChild Is Nothing Then
-                                            strXML = myOriginalProperty.Name
+                                            strXML = myOriginalProperty.GetXMLString
                                             If Not String.IsNullOrEmpty(strXML) Then
-                                                SetElementContent(CurrentChild, strXML)
+                                                SetElementInnerXml(CurrentChild, strXML)
                                             End If
                                         End If
                                     Next
