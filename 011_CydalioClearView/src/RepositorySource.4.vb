@@ -52,16 +52,19 @@ Partial Public Class RepositorySource
                 mResult = mReportGroup.Repository Is Nothing
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = Not mReportGroup.Repository.Authenticated
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = Not mReportGroup.Repository.IsAdmin
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = mReportGroup.Rename(e.Label, mGroupErrorInfo)

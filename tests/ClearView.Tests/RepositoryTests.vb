@@ -194,6 +194,29 @@ Public Class RepositoryTests
         Assert.DoesNotContain(MyRepository.ReportGroups.Cast(Of ReportGroup), Function(g) g.ObjectName = "Sales " & mvarName)
     End Sub
 
+    ' The label MyText typed over MyNode's by a user without edit rights: the stand-in's one login is an administrator,
+    ' so the connected repository is told it is not once the edit has begun.
+    Private Sub RenameWithoutRights(ByVal MyNode As TreeNode, ByVal MyText As String)
+        MenuClick(MyNode, "Rename")
+        Dim MyRepository As PowerPanelsRepository = CType(MyNode.TreeView.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Repository " & mvarName).Tag, PowerPanelsRepository)
+        MyRepository.GetType.GetField("mvarIsAdmin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(MyRepository, False)
+        Explorer.GetType.GetMethod("Me_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Explorer,
+            New Object() {Explorer, New NodeLabelEditEventArgs(MyNode, MyText)})
+    End Sub
+
+    ''' <summary>
+    ''' A user without edit rights renames no report group (the checks cancelled the edit, and Rename still ran).
+    ''' </summary>
+    <Fact>
+    Public Sub AReportGroupKeepsItsNameInTheRepositoryWhenTheUserMayNotEditIt()
+        Dim MyServer As TreeNode = Connect("PowerPanels1")
+        NewGroup(MyServer, "Sales " & mvarName)
+        RenameWithoutRights(Find("Sales " & mvarName), "Weekly " & mvarName)
+        Dim MyRepository As PowerPanelsRepository = CType(MyServer.Tag, PowerPanelsRepository)
+        MyRepository.Refresh()
+        Assert.Contains(MyRepository.ReportGroups.Cast(Of ReportGroup), Function(g) g.ObjectName = "Sales " & mvarName)
+    End Sub
+
     ' The sample pivot designed and published into the subgroup Monthly of the group Published; the report's node.
     Private Function Publish() As TreeNode
         NewGroup(Connect("PowerPanels1"), "Published " & mvarName)
