@@ -89,16 +89,19 @@ Partial Public Class RepositorySource
                 mResult = mReport.Repository Is Nothing
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = Not mReport.Repository.Authenticated
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = Not mReport.Repository.IsAdmin
                 If mResult Then
                     e.CancelEdit = True
+                    Exit Sub
                 End If
 
                 mResult = mReport.Rename(e.Label, mReportErrorInfo)

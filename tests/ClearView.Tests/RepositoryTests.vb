@@ -275,6 +275,22 @@ Public Class RepositoryTests
     End Sub
 
     ''' <summary>
+    ''' A user without edit rights renames no report (the checks cancelled the edit, and Rename still ran).
+    ''' </summary>
+    <Fact>
+    Public Sub AReportKeepsItsNameInTheRepositoryWhenTheUserMayNotEditIt()
+        Try
+            Dim MyReport As TreeNode = Publish()
+            RenameWithoutRights(MyReport, "Renamed " & mvarName)
+            Dim MyGroup As ReportGroup = CType(MyReport.Parent.Tag, ReportGroup)
+            MyGroup.Refresh()
+            Assert.Equal("Dashboard " & mvarName, MyGroup.Reports.Cast(Of Report).Single().ObjectName)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' After the menu's Rename, a real double-click on the selected report opens it and begins no rename (Mono
     ''' began one at the first press, and the second fell into the edit box).
     ''' </summary>
