@@ -26,31 +26,19 @@ Public Class PivotLayoutTests
         End Using
     End Sub
 
-    ''' <summary>Showing distinct members takes the value given, also when it is the one already set: the setting saved and the axis's own flag agree.</summary>
+    ''' <summary>Showing distinct members and server formatting take the value given, also when it is the one already set: the setting saved and the query's own flag agree.</summary>
     <Fact>
-    Public Sub DistinctMembersTakeTheValueGivenTwice()
+    Public Sub PivotOptionsTakeTheValueGivenTwice()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
             Dim MyTable As Cydalio.Win.OLAP.PivotTable = MySample.Table
             For MyPass As Integer = 1 To 2
                 MyTable.ShowDistinctMembersInRows = True
                 MyTable.ShowDistinctMembersInColumns = True
-                SamplePivotTable.WaitForQuery(MyTable)
-            Next
-            Assert.Equal({True, True}, {MyTable.ShowDistinctMembersInRows, MyTable.ShowDistinctMembersInColumns})
-            Assert.Equal({True, True}, {MyTable.ParserBuilder.RowParser.EnableDistinctMembers, MyTable.ParserBuilder.ColumnParser.EnableDistinctMembers})
-        End Using
-    End Sub
-
-    ''' <summary>Server formatting set on twice stays on in the query as in the setting saved.</summary>
-    <Fact>
-    Public Sub ServerFormattingTakesTheValueGivenTwice()
-        Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
-            Dim MyTable As Cydalio.Win.OLAP.PivotTable = MySample.Table
-            For MyPass As Integer = 1 To 2
                 MyTable.UseServerFormatting = True
                 SamplePivotTable.WaitForQuery(MyTable)
             Next
-            Assert.Equal({True, True}, {MyTable.UseServerFormatting, MyTable.ParserBuilder.UseServerFormatting})
+            Assert.Equal({True, True, True}, {MyTable.ShowDistinctMembersInRows, MyTable.ShowDistinctMembersInColumns, MyTable.UseServerFormatting})
+            Assert.Equal({True, True, True}, {MyTable.ParserBuilder.RowParser.EnableDistinctMembers, MyTable.ParserBuilder.ColumnParser.EnableDistinctMembers, MyTable.ParserBuilder.UseServerFormatting})
         End Using
     End Sub
 
