@@ -146,6 +146,7 @@ Partial Public Class AdomdPivotTable
                                 ' measures hierarchy gets the measures icon even if it is also
                                 ' flagged as time or parent-child.
                                 Select Case True
+                                    Case mParentHierarchy Is Nothing
                                     Case mParentHierarchy.IsMeasureHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(56))
                                     Case mParentHierarchy.IsTimeHierarchy
@@ -171,6 +172,7 @@ Partial Public Class AdomdPivotTable
                                 SetData(HeaderRowCount - 1, lCol, " " & mColumnLabel & " ")
 
                                 Select Case True
+                                    Case mChildHierarchy Is Nothing
                                     Case mChildHierarchy.IsMeasureHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(56))
                                     Case mChildHierarchy.IsTimeHierarchy
