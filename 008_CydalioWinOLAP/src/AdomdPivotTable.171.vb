@@ -85,6 +85,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     Next
             End Select
+            StDev = CType(Me.Value(LastCoord, SpreadColumn), PivotMeasure)
 
             'we know now how many times to iterate
             For z = 0 To Count - 1
