@@ -126,8 +126,9 @@ Partial Public Class AdomdPivotTable
                 ColumnIndex2 = pLevel2.AxisIndex
                 If ColumnIndex2 = PivotAxisIndex.None Then Exit Sub
 
-                ' The pivot member is added as a filter unchanged, keeping its own axis index.
-                PivotDefinition.Filters.Items.Add(New ParserObject(pLevel2))
+                ' The pivot member becomes a new filter member with axis index Filter, as in the
+                ' member branch, so the filter does not share the axis's object.
+                PivotDefinition.Filters.Items.Add(New ParserObject(New PivotMember(pLevel2.UniqueName, pLevel2.Caption, PivotAxisIndex.AxisIndexFilter, pLevel2.Level)))
                 PivotDefinition.Filters.IsDirty = True
 
                 Select Case ColumnIndex2
