@@ -39,14 +39,14 @@ Partial Public Class AdomdPivotTable
         If hinsert Is Nothing Then Exit Sub
         sobjmToAdd = New OlapParser.ParserObjects
         ' A Nothing or empty selection leaves the grid and the query unchanged.
-        sobjmToAdd = Me.GetAddRemoveMembers(hinsert, PivotAxisIndex.NullIndex)
+        sobjmToAdd = Me.GetAddRemoveMembers(hinsert)
         If sobjmToAdd Is Nothing Then Exit Sub
         If sobjmToAdd.Count <= 0 Then Exit Sub
 
         mql = String.Empty
         axis = Me.GetTableAxisIndex(mcompare)
         ' A member that is on neither rows nor columns gives no query.
-        If axis = PivotAxisIndex.NullIndex Then Exit Sub
+        If axis = PivotAxisIndex.None Then Exit Sub
         h = Nothing
         Select Case CInt(axis)
             Case 0
