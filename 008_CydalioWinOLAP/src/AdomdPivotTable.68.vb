@@ -393,13 +393,12 @@ Partial Public Class AdomdPivotTable
                                 If TimeSerieId IsNot Nothing AndAlso Not TimeSerieId.InnerText = String.Empty Then
                                     TimeSerie.UseGenerate = CBool(TimeSerieId.InnerText)
                                 End If
+                            End If
 
-                                ' This is inside the RequireDateSubMember branch. A range for
-                                ' which that property is False never reaches ParserObjects.
-                                Dim Pm As New Cydalio.OlapParser.ParserObject(TimeSerie)
-                                If Pm.IsValidObject Then
-                                    ParserObjects.Add(Pm)
-                                End If
+                            ' The range is added whether or not it requires date sub-members.
+                            Dim Pm As New Cydalio.OlapParser.ParserObject(TimeSerie)
+                            If Pm.IsValidObject Then
+                                ParserObjects.Add(Pm)
                             End If
                         End If
                     ' A single time member can carry parallel periods and periods-to-date.
