@@ -49,14 +49,14 @@ Partial Public Class AdomdPivotTable
         If axis = PivotAxisIndex.None Then Exit Sub
         h = Nothing
         Select Case CInt(axis)
-            Case 0
+            Case 1
                 h = CType(Me.ParserBuilder.RowParser.ParserHierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
                 ' The order matters. SetMembers must come before Update, and Update before Build,
                 ' or the built query keeps the old members.
                 Me.ParserBuilder.RowParser.SetMembers(hinsert, sobjmToAdd)
                 Me.ParserBuilder.RowParser.Update(axis, False)
                 mql = mvarParserBuilder.Build
-            Case 1
+            Case 0
                 h = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
                 Me.ParserBuilder.ColumnParser.SetMembers(hinsert, sobjmToAdd)
                 Me.ParserBuilder.ColumnParser.Update(axis, False)
