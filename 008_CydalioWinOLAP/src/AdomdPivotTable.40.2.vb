@@ -17,8 +17,8 @@ Partial Public Class AdomdPivotTable
         Dim MyReturnValue As AdomdMembers = New AdomdMembers
         If mvarCellSet Is Nothing Then Return MyReturnValue
         Select Case MyTableAxisIndex
-            Case PivotAxisIndex.Rows
-                ' Rows read axis 0 and Columns read axis 1; the count check avoids an out-of-range
+            Case PivotAxisIndex.Columns
+                ' Columns read axis 0 and Rows read axis 1; the count check avoids an out-of-range
                 ' index when the result has fewer axes.
                 If mvarCellSet.Axes.Count > 0 Then
                     If mvarCellSet.Axes(0) Is Nothing Then Return MyReturnValue
@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
                     Return MyReturnValue
                 End If
                 Return MyReturnValue
-            Case PivotAxisIndex.Columns
+            Case PivotAxisIndex.Rows
                 If mvarCellSet.Axes.Count > 1 Then
                     If mvarCellSet.Axes(1) Is Nothing Then Return MyReturnValue
                     For Each TuplePosition As Position In mvarCellSet.Axes(1).Positions
