@@ -274,7 +274,9 @@ Partial Public Class AdomdPivotTable
                     '------------------------Add COL_Max
                     maxVal = Double.MinValue
                     For row = _ColumnCount To _BindGrid.Rows.Count - 1
-                        If _BindGrid.Item(row, i) Is Nothing Then
+                        ' A data row holds its member in the last row-header column, so a row
+                        ' with nothing there only takes the data style.
+                        If _BindGrid.Item(row, LeftFields.Count - 1) Is Nothing Then
                             _BindGrid.SetStyle(row, col.Index, CType(Me.Item(PivotTableStyles.DataStyle), C1.Win.C1FlexGrid.CellStyle))
                         Else
                             ' The maximum is reset for each row, so every row gets its own
