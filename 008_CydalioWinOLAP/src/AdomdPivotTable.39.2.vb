@@ -74,12 +74,12 @@ Partial Public Class AdomdPivotTable
                                     For Each MyOP As ParserObject In mvarParserBuilder.Parser.SelectedFilters
 
                                         ' Selected filters are matched by their parent's name
-                                        ' against the hierarchy id, but the member added is
-                                        ' looked up by ParentId, so one the cube lacks adds
+                                        ' against the hierarchy id, and the member added is
+                                        ' looked up by its own Id, so one the cube lacks adds
                                         ' nothing.
                                         If MyOP.Parent.Name.Equals(MyFilter.Heirarchy.Id) Then
 
-                                            Dim MyAddMember As Member = Me.Cube.GetMember(MyOP.ParentId)
+                                            Dim MyAddMember As Member = Me.Cube.GetMember(MyOP.Id)
 
                                             If MyAddMember IsNot Nothing Then
                                                 MyMembers.Add(MyAddMember)
