@@ -58,4 +58,11 @@ Public Class DistributionTests
         Assert.Equal(1.0, New Normal(0, 1).CDF(20), 9)
     End Sub
 
+    <Fact>
+    Public Sub BetaCharacteristicValuesGiveTheVarianceOfTheShapes()
+        ' Bounds 0 and 10 with shapes 2 and 3: variance 2 * 3 * 10^2 / ((2 + 3 + 1) * (2 + 3)^2) = 4.
+        Dim Values As DistributionCharacteristicValues = Distribution.CV(Distribution.DistributionTypeEnum.Beta, 0, 10, New Double() {2, 3})
+        Assert.Equal(4, Values.Variance, 9)
+    End Sub
+
 End Class

@@ -359,7 +359,7 @@ Partial Public Class Distribution
             End If
 
             'Variance
-            .Variance = (Scale * Shape1 * (Scale - Location) ^ 2) / ((Shape1 + Shape2 + 1.0) * (Shape1 + Shape2) ^ 2)
+            .Variance = (Shape1 * Shape2 * (Scale - Location) ^ 2) / ((Shape1 + Shape2 + 1.0) * (Shape1 + Shape2) ^ 2)
 
             'Kurtosis
             Aaaa = ((Shape1 ^ 2) * (Shape2 + 2.0) + 2.0 * (Shape2 ^ 2) + Shape1 * Shape2 * (Shape2 - 2.0)) * (Shape1 + Shape2 + 1.0)
