@@ -191,15 +191,15 @@ Namespace Network
                 scsState = GetServiceState(ServiceName)
 
                 ' Running returns True at once without waiting. StartPending and ContinuePending
-                ' send no command and go straight to the wait loop below.
+                ' send no command and go straight to the wait loop below. StopPending waits up to
+                ' 10 seconds for Stopped and then starts the service.
                 Select Case scsState
                     Case ServiceProcess.ServiceControllerStatus.Stopped
                         scController.Start()
                     Case ServiceProcess.ServiceControllerStatus.StartPending
                     Case ServiceProcess.ServiceControllerStatus.StopPending
-                        If (scController.CanStop = True) Then
-                            scController.Continue()
-                        End If
+                        scController.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(10))
+                        scController.Start()
                     Case ServiceProcess.ServiceControllerStatus.Running
                         scController.Close()
                         Return True
@@ -218,7 +218,8 @@ Namespace Network
                 End Select
             Catch ex As Exception
                 ' Errors from reading the flags or sending the command close the controller and
-                ' reach the caller as exceptions. A timeout is the only failure reported as False.
+                ' reach the caller as exceptions, as does a service still stopping after the
+                ' 10 seconds. Not reaching Running below is the only failure reported as False.
                 If Not (scController Is Nothing) Then
                     scController.Close()
                 End If
@@ -280,9 +281,8 @@ Namespace Network
                         scController.Start()
                     Case ServiceProcess.ServiceControllerStatus.StartPending
                     Case ServiceProcess.ServiceControllerStatus.StopPending
-                        If (scController.CanStop = True) Then
-                            scController.Continue()
-                        End If
+                        scController.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(10))
+                        scController.Start()
                     Case ServiceProcess.ServiceControllerStatus.Running
                         scController.Close()
                         Return True
