@@ -14,6 +14,12 @@ Public Class DistributionTests
     End Sub
 
     <Fact>
+    Public Sub NormalCdfOfTheDistributionFunctionsFollowsTheScale()
+        ' X 12 with location 10 and scale 2 lies one scale above the location.
+        Assert.Equal(0.841345, Distribution.NormalCDF(12, 10, 2), 4)
+    End Sub
+
+    <Fact>
     Public Sub RayleighCdfComesFromTheChiWithTwoDegreesOfFreedom()
         ' Rayleigh CDF: 1 - exp(-x^2 / (2 sigma^2)); x = sigma gives 1 - exp(-1/2).
         Assert.Equal(1 - System.Math.Exp(-0.5), New Rayleigh(1).CDF(1), 4)

@@ -221,7 +221,7 @@ Partial Public Class Distribution
         ' Location. Example: X 12, Location 10, Scale 2 gives Z = 1, and the standard normal CDF
         ' of 1 is about 0.8413.
         Z = (X - Location) / Scale
-        N = NormalCDF(Z, 0, 1)
+        N = SpecialFunctions.StdNormalCDF(Z)
 
         Return N
     End Function
