@@ -61,4 +61,32 @@ Public Class DialogParameterTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The query tab of a parameter's value list lists the query's OLAP data sources and selects the
+    ''' first (InitialiseControlState, which reads the tab before that first item is selected).
+    ''' </summary>
+    <Fact>
+    Public Sub TheQueryTabListsTheOlapDataSourcesAndSelectsTheFirst()
+        Dim MyDirectory As String = IO.Path.Combine(IO.Path.GetTempPath(), "DialogParameterTests" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(MyDirectory)
+        Try
+            Dim MyClient As DataSourceClient = New Solution(Nothing, MyDirectory).DataSourceClient
+            Dim MySource As New DataSource(MyClient, "Sales cube", "olap1", "Sales", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+            Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+            Assert.True(MyClient.RegisterDatasource(MySource, MyError))
+
+            Using MySourceControl As New ParameterValueSource, MyQuery As New Cydalio.Win.OLAP.SQLTable(MySource, String.Empty, String.Empty)
+                MySourceControl.Query = MyQuery
+                Find(Of C1.Win.C1Command.C1DockingTab)(MySourceControl, "TabMain").SelectedIndex = 1
+                GetType(ParameterValueSource).GetMethod("InitialiseControlState", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MySourceControl, {Nothing})
+
+                Dim MySources As ComboBox = Find(Of ComboBox)(MySourceControl, "CboDataSources")
+                Assert.Equal({"Sales cube"}, MySources.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray())
+                Assert.Equal(0, MySources.SelectedIndex)
+            End Using
+        Finally
+            IO.Directory.Delete(MyDirectory, True)
+        End Try
+    End Sub
+
 End Class

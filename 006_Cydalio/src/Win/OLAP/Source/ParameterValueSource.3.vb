@@ -96,7 +96,7 @@ Partial Public Class ParameterValueSource
                 If CboDataSources.Items.Count > 0 Then
                     tObj = CboDataSources.SelectedItem
                     ' Exact type checks, so subclasses of ComboItem or DataSource are ignored.
-                    If tObj.GetType Is GetType(ComboItem) Then
+                    If tObj IsNot Nothing AndAlso tObj.GetType Is GetType(ComboItem) Then
                         ds = CType(tObj, ComboItem)
                         If ds.Tag IsNot Nothing AndAlso ds.Tag.GetType Is GetType(DataSource) Then
                             ParamQuery.DataSource = New PivotParameterDataSource(CType(ds.Tag, DataSource))
