@@ -89,4 +89,22 @@ Public Class DialogParameterTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' On the list tab the same pass reads the grid's rows into the value list: the displayed value
+    ''' (column 1) and the substitution value (column 2) each keep their place.
+    ''' </summary>
+    <Fact>
+    Public Sub TheListTabReadsEachRowsDisplayedAndSubstitutionValue()
+        Using MySourceControl As New ParameterValueSource
+            Dim MyGrid As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(MySourceControl, "C1FlexSubstitutionList")
+            MyGrid.Rows.Count = 2
+            MyGrid(1, 1) = "2024"
+            MyGrid(1, 2) = "[Date].[Year].&[2024]"
+            GetType(ParameterValueSource).GetMethod("InitialiseControlState", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MySourceControl, {Nothing})
+
+            Dim MyItem As PivotParameterSubstitutionItem = MySourceControl.List.Cast(Of PivotParameterSubstitutionItem)().Single()
+            Assert.Equal({"2024", "[Date].[Year].&[2024]"}, {MyItem.DisplayName, MyItem.KeyName})
+        End Using
+    End Sub
+
 End Class

@@ -81,12 +81,12 @@ Partial Public Class ParameterValueSource
 
         Select Case TabMain.SelectedIndex
             Case 0
-                ' Row 0 is the header row. Column 1 holds the value and column 2 the label, and
+                ' Row 0 is the header row. Column 1 holds the label and column 2 the value, and
                 ' rows that fail IsValid are dropped.
                 For I = 1 To C1FlexSubstitutionList.Rows.Count - 1
                     MySub = New PivotParameterSubstitutionItem
-                    MySub.KeyName = Trim(CStr(C1FlexSubstitutionList(I, 1)))
-                    MySub.DisplayName = Trim(CStr(C1FlexSubstitutionList(I, 2)))
+                    MySub.KeyName = Trim(CStr(C1FlexSubstitutionList(I, 2)))
+                    MySub.DisplayName = Trim(CStr(C1FlexSubstitutionList(I, 1)))
                     If MySub.IsValid Then
                         List.Add(MySub)
                     End If
