@@ -405,10 +405,9 @@ Namespace Graph
             MyBuilder = ""
 
             MyBuilder = MyBuilder & "AnnoFormat:" & System.Xml.XmlConvert.ToString(Me.AnnoFormat) & ";"
-            ' Text values are written without escaping. The format therefore relies on
-            ' AnnoFormatString and Title holding no ";", and no text containing another key such
-            ' as "Max:".
-            MyBuilder = MyBuilder & "AnnoFormatString:" & CStr(Me.AnnoFormatString) & ";"
+            ' Text values are written as encoded local names, so a ";" or another key such as
+            ' "Max:" inside AnnoFormatString or Title is escaped and ParseString decodes it.
+            MyBuilder = MyBuilder & "AnnoFormatString:" & XmlConvert.EncodeLocalName(Me.AnnoFormatString) & ";"
             MyBuilder = MyBuilder & "AnnoMethod:" & System.Xml.XmlConvert.ToString(Me.AnnoMethod) & ";"
             MyBuilder = MyBuilder & "AnnoPosition:" & System.Xml.XmlConvert.ToString(Me.AnnoPosition) & ";"
             ' Booleans are written as "true" or "false". XmlConvert.ToBoolean also accepts "1" and
@@ -420,7 +419,7 @@ Namespace Graph
             MyBuilder = MyBuilder & "AutoMin:" & System.Xml.XmlConvert.ToString(Me.AutoMin) & ";"
             MyBuilder = MyBuilder & "Max:" & System.Xml.XmlConvert.ToString(Me.Max) & ";"
             MyBuilder = MyBuilder & "Min:" & System.Xml.XmlConvert.ToString(Me.Min) & ";"
-            MyBuilder = MyBuilder & "Title:" & CStr(Me.Title) & ";"
+            MyBuilder = MyBuilder & "Title:" & XmlConvert.EncodeLocalName(Me.Title) & ";"
             MyBuilder = MyBuilder & "UnitMajor:" & System.Xml.XmlConvert.ToString(Me.UnitMajor) & ";"
             MyBuilder = MyBuilder & "UnitMinor:" & System.Xml.XmlConvert.ToString(Me.UnitMinor) & ";"
             MyBuilder = MyBuilder & "Visible:" & System.Xml.XmlConvert.ToString(Me.Visible) & ";"
@@ -534,7 +533,7 @@ Namespace Graph
                                 MyArray(Index) = MyArray(Index).Replace("AnnoFormatString:", "")
                                 MyArray(Index) = MyArray(Index).Replace(";", "")
                                 If MyArray(Index) <> "" Then
-                                    _AnnoFormatString = CStr(MyArray(Index))
+                                    _AnnoFormatString = XmlConvert.DecodeName(MyArray(Index))
                                 End If
 
                             Case MyArray(Index).Contains("AnnoMethod:")
@@ -606,7 +605,7 @@ Namespace Graph
                                 MyArray(Index) = MyArray(Index).Replace("Title:", "")
                                 MyArray(Index) = MyArray(Index).Replace(";", "")
                                 If MyArray(Index) <> "" Then
-                                    _Title = CStr(MyArray(Index))
+                                    _Title = XmlConvert.DecodeName(MyArray(Index))
                                 End If
 
                             Case MyArray(Index).Contains("UnitMajor:")
