@@ -210,8 +210,8 @@ Namespace Graph
       ' Property Integer
       sReturn += "Orientation:" + XmlConvert.ToString(Me.Orientation) + ";"
 
-      ' Property String
-      sReturn += "Text:" + Me.Text + ";"
+      ' Property String, encoded so a ";" or another setting's label in it reads back as text
+      sReturn += "Text:" + XmlConvert.EncodeLocalName(Me.Text) + ";"
 
       ' Property Integer
       sReturn += "Type:" + XmlConvert.ToString(Me.Type) + ";"
@@ -337,7 +337,7 @@ Namespace Graph
                 ' therefore reads back as whatever Text held before, not as empty.
                 bValid = (sParts(iNext) <> "")
                 If bValid Then
-                  sValue = sParts(iNext)
+                  sValue = XmlConvert.DecodeName(sParts(iNext))
                 End If
 
               Case sParts(iNext).Contains("Type:")
