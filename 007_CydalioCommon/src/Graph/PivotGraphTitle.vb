@@ -103,7 +103,8 @@ Namespace Graph
 
             returnValue = String.Concat(returnValue, "Compass:", XmlConvert.ToString(Me.Compass), ";")
             returnValue = String.Concat(returnValue, "Enabled:", XmlConvert.ToString(Me.Enabled), ";")
-            returnValue = String.Concat(returnValue, "Title:", Me.Title, ";")
+            ' The title is encoded, so a ";" or a label such as "Enabled:" in it reads back as text.
+            returnValue = String.Concat(returnValue, "Title:", XmlConvert.EncodeLocalName(Me.Title), ";")
 
             BuildString = returnValue
         End Function
@@ -215,7 +216,7 @@ Namespace Graph
                                 StrArray(lngLoop) = StrArray(lngLoop).Replace(";", "")
                                 aBoolean = (StrArray(lngLoop) <> "")
                                 If aBoolean = True Then
-                                    aTitle = StrArray(lngLoop)
+                                    aTitle = XmlConvert.DecodeName(StrArray(lngLoop))
                                 End If
                         End Select
                     End If
