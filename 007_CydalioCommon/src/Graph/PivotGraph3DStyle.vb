@@ -379,11 +379,11 @@ Namespace Graph
             ' XmlConvert writes "true" or "false", which XmlConvert.ToBoolean reads back.
             ' ToBoolean also accepts "1" and "0".
             lovBuild &= "Autowrap:" & XmlConvert.ToString(Me.Autowrap) & ";"
-            ' Colours are written as OLE colour integers. ToOle packs red into the low byte, so
-            ' Color.Red is written as 255 and Color.Blue as 16711680.
-            lovBuild &= "BackColor1:" & ColorTranslator.ToOle(Me.BackColor1).ToString & ";"
-            lovBuild &= "BackColor2:" & ColorTranslator.ToOle(Me.BackColor2).ToString & ";"
-            lovBuild &= "BorderColor:" & ColorTranslator.ToOle(Me.BorderColor).ToString & ";"
+            ' Colours are written as "#" and the eight hex digits of ToArgb, so the alpha of a
+            ' transparent colour is kept: Color.Red is written as #FFFF0000.
+            lovBuild &= "BackColor1:#" & Me.BackColor1.ToArgb.ToString("X8") & ";"
+            lovBuild &= "BackColor2:#" & Me.BackColor2.ToArgb.ToString("X8") & ";"
+            lovBuild &= "BorderColor:#" & Me.BorderColor.ToArgb.ToString("X8") & ";"
             lovBuild &= "BorderRounding:" & Me.BorderRounding.ToString & ";"
             lovBuild &= "BorderStyle:" & Me.BorderStyle.ToString & ";"
             lovBuild &= "BorderWidth:" & Me.BorderWidth.ToString & ";"
@@ -393,7 +393,7 @@ Namespace Graph
             lovBuild &= "FontSize:" & Me.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";"
             lovBuild &= "FontStyle:" & CType(Me.Font.Style, System.Drawing.FontStyle).ToString & ";"
             lovBuild &= "GraphicsUnit:" & CType(Me.Font.Unit, System.Drawing.GraphicsUnit).ToString & ";"
-            lovBuild &= "ForeColor:" & ColorTranslator.ToOle(Me.ForeColor).ToString & ";"
+            lovBuild &= "ForeColor:#" & Me.ForeColor.ToArgb.ToString("X8") & ";"
             lovBuild &= "Gradient:" & Me.Gradient.ToString & ";"
             lovBuild &= "Hatch:" & Me.Hatch.ToString & ";"
             lovBuild &= "ImageAlignment:" & Me.ImageAlignment.ToString & ";"
@@ -594,30 +594,30 @@ Namespace Graph
                                 ls(i) = ls(i).Replace("BackColor1:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    ' FromOle reverses the ColorTranslator.ToOle used in
-                                    ' BuildString.
-                                    myBackcolor1 = ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i)))
+                                    ' "#" and hex digits are the ARGB that BuildString writes. A
+                                    ' plain number, as older styles hold, is an OLE colour.
+                                    myBackcolor1 = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
                                 End If
 
                             Case ls(i).Contains("BackColor2:")
                                 ls(i) = ls(i).Replace("BackColor2:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myBackColor2 = ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i)))
+                                    myBackColor2 = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
                                 End If
 
                             Case ls(i).Contains("ForeColor:")
                                 ls(i) = ls(i).Replace("ForeColor:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myForeColor = ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i)))
+                                    myForeColor = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
                                 End If
 
                             Case ls(i).Contains("BorderColor:")
                                 ls(i) = ls(i).Replace("BorderColor:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myBorderColor = ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i)))
+                                    myBorderColor = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
                                 End If
 
                             Case ls(i).Contains("BorderRounding:")
