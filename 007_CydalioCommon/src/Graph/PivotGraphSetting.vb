@@ -394,7 +394,7 @@ Public Class PivotGraphSetting
     End Sub
 
     ''' <summary>
-    ''' Follows the same steps as the single-argument overload.
+    ''' Follows the same steps as the single-argument overload, and also writes the new name.
     ''' </summary>
     Public Sub SetnnerXML(ByVal MyNewName As String, ByVal MyInnerXml As String)
 
@@ -417,6 +417,7 @@ Public Class PivotGraphSetting
         If (mvarPivotGraphVisualEffects IsNot Nothing) Then mvarPivotGraphVisualEffects = Nothing
 
         mvarItemRoot.InnerXml = MyInnerXml
+        mvarItemRoot.SetAttribute("name", MyNewName)
 
         SaveDocument()
 
