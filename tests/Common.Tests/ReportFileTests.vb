@@ -98,4 +98,69 @@ Public Class ReportFileTests
         Assert.True(Loaded.Visible)
     End Sub
 
+    <Fact>
+    Public Sub GraphAxisLegendAndTitleTextsKeepSemicolonsAndKeyWords()
+        Dim Axis As New PivotGraph3DAxisProperty(Nothing)
+        Axis.AnnoFormatString = "#,##0.00;(#,##0.00)"
+        Axis.Title = "Sales; Min: 0"
+        Axis.Max = 10
+        Dim LoadedAxis As New PivotGraph3DAxisProperty(Nothing)
+        LoadedAxis.ParseString(Axis.BuildString())
+        Assert.Equal("#,##0.00;(#,##0.00)", LoadedAxis.AnnoFormatString)
+        Assert.Equal("Sales; Min: 0", LoadedAxis.Title)
+        Assert.Equal(10.0R, LoadedAxis.Max)
+
+        Dim Legend As New PivotGraph3DLegend(Nothing)
+        Legend.Text = "Regions; Type: all"
+        Legend.Type = 3
+        Dim LoadedLegend As New PivotGraph3DLegend(Nothing)
+        LoadedLegend.ParseString(Legend.BuildString())
+        Assert.Equal("Regions; Type: all", LoadedLegend.Text)
+        Assert.Equal(3, LoadedLegend.Type)
+
+        Dim Setting As New PivotGraphSetting()
+        Dim Title As New PivotGraphTitle(Setting)
+        Title.Title = "Q1; Enabled: no"
+        Title.Compass = 3
+        Dim LoadedTitle As New PivotGraphTitle(Setting)
+        LoadedTitle.ParseString(Title.BuildString())
+        Assert.Equal("Q1; Enabled: no", LoadedTitle.Title)
+        Assert.Equal(3, LoadedTitle.Compass)
+        Assert.True(LoadedTitle.Enabled)
+
+        ' A title saved before the texts were encoded still reads back as it was written.
+        LoadedTitle.ParseString("Compass:1;Enabled:true;Title:Sales 2010_x;")
+        Assert.Equal("Sales 2010_x", LoadedTitle.Title)
+    End Sub
+
+    <Fact>
+    Public Sub Graph3DStylesKeepTransparentColours()
+        Dim Style As New PivotGraph3DStyle(Nothing)
+        Style.BackColor2 = Color.FromArgb(128, 255, 0, 0)
+        Dim Loaded As New PivotGraph3DStyle(Nothing)
+        Loaded.ParseString(Style.BuildString())
+        Assert.Equal(Color.Transparent.ToArgb, Loaded.BackColor1.ToArgb)
+        Assert.Equal(Color.FromArgb(128, 255, 0, 0).ToArgb, Loaded.BackColor2.ToArgb)
+        Assert.Equal(Color.Black.ToArgb, Loaded.ForeColor.ToArgb)
+
+        ' A style saved with OLE colour numbers still reads back.
+        Loaded.ParseString("ForeColor:255;")
+        Assert.Equal(Color.Red.ToArgb, Loaded.ForeColor.ToArgb)
+
+        Dim View As New PivotGraph3DView(Nothing)
+        Dim LoadedView As New PivotGraph3DView(Nothing)
+        LoadedView.ParseString(View.BuildString())
+        Assert.Equal(Color.Transparent.ToArgb, LoadedView.BackColor.ToArgb)
+    End Sub
+
+    <Fact>
+    Public Sub GraphSettingsTakeTheNewNameWithTheirContent()
+        Dim Doc As New XmlDocument
+        Doc.LoadXml("<PivotGraphSetting name=""Old""/>")
+        Dim Setting As New PivotGraphSetting(Doc.DocumentElement)
+        Setting.SetnnerXML("New", Setting.GetInnerXML())
+        Assert.Equal("New", Setting.ItemName)
+        Assert.Equal("New", Doc.DocumentElement.GetAttribute("name"))
+    End Sub
+
 End Class
