@@ -72,12 +72,12 @@ Partial Public Class AdomdPivotTable
                 rowPos += 1
                 colPos = 0
                 For gridCol = gridRange.c1 To gridRange.c2
+                    ' The column index advances for every cell, so each value keeps its own
+                    ' column and an empty cell's slot stays 0.
+                    colPos += 1
                     selectedValObject = Me.GetCellValue(gridRow, gridCol)
                     t = Not (selectedValObject Is Nothing)
                     If t Then
-                        ' The column index advances only for non-null cells, so values are
-                        ' packed to the left of each row and unused trailing slots stay 0.
-                        colPos += 1
                         ' A non-null value that is not numeric is stored as 0.
                         vals.SetValue(0, rowPos, colPos)
                         t = IsNumeric(selectedValObject)
