@@ -48,10 +48,10 @@ Partial Public Class AdomdPivotTable
                 colIndex = 0
                 For col = lRange.c1 To lRange.c2
                     vObject = GetCellValue(row, col)
-                    ' Cells with no value take no slot, so later values in the row move left and
-                    ' the unused slots at the row's end stay 0.
+                    ' Every cell takes its own slot, so each value keeps its column and an empty
+                    ' cell's slot stays 0.
+                    colIndex += 1
                     If vObject IsNot Nothing Then
-                        colIndex += 1
                         ' Non-numeric values stay 0.
                         l2array.SetValue(0, rowIndex, colIndex)
                         If IsNumeric(vObject) Then

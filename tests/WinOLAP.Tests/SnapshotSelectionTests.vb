@@ -41,4 +41,22 @@ Public Class SnapshotSelectionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ABlockOfSnapshotCellsWithEmptyCellsKeepsEachValueInItsColumn()
+        Using MyForm As New HostForm(), MySample As New SamplePivotTable("SELECT {[Product].[Product].[Product].MEMBERS} ON COLUMNS, {[Date].[Calendar].[Month].MEMBERS} ON ROWS FROM [Sales] WHERE ([Measures].[Sales Amount])", MyForm)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyLast As Integer = MyTable.Cols.Count - 1
+            MyTable.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.SnapShot
+            Assert.Null(MyTable.GetCellValue(1, 1))
+
+            MyTable.Select(1, 1, 1, MyLast)
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTable, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Dim MyRange As PivotRange = CType(MyForm.Events.Single(Function(e) e.Key = PivotTableEvents.MultiCellSelected).Value, PivotRange)
+            Dim MyValues As Double() = CType(MyRange.Data, Cydalio.Common.Math.Statistics.DescriptiveStatistics).ValuesY
+            For MyColumn As Integer = 1 To MyLast
+                If MyTable.GetCellValue(1, MyColumn) IsNot Nothing Then Assert.Equal(CDbl(MyTable.GetCellValue(1, MyColumn)), MyValues(MyColumn - 1), 6)
+            Next
+        End Using
+    End Sub
+
 End Class
