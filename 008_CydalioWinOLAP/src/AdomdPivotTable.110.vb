@@ -284,9 +284,11 @@ Partial Public Class AdomdPivotTable
                                         End If
                                     Next
 
+                                    ' A column already counted for an earlier measure keeps its
+                                    ' count; only a column no measure has filled gets 0.
                                     If cpt <> 0 Then
                                         Me.SetCell(xr.Index, ColIndex, FormatNumber(cpt, 0, TriState.True, TriState.False, TriState.True))
-                                    Else
+                                    ElseIf Me.GetCell(xr.Index, ColIndex) Is Nothing Then
                                         Me.SetCell(xr.Index, ColIndex, FormatNumber(0, 0, TriState.True, TriState.False, TriState.True))
                                     End If
                                 End If
@@ -346,9 +348,11 @@ Partial Public Class AdomdPivotTable
                                         End If
                                     Next
 
+                                    ' A column already counted for an earlier measure keeps its
+                                    ' count; only a column no measure has filled gets 0.
                                     If cpt <> 0 Then
                                         Me.SetCell(xr.Index, ColIndex, FormatNumber(cpt, 0, TriState.True, TriState.False, TriState.True))
-                                    Else
+                                    ElseIf Me.GetCell(xr.Index, ColIndex) Is Nothing Then
                                         Me.SetCell(xr.Index, ColIndex, FormatNumber(0, 0, TriState.True, TriState.False, TriState.True))
                                     End If
                                 End If
