@@ -55,7 +55,7 @@ Partial Public Class AdomdPivotTable
 
                         ' A single member on the level is not reported; at least two are needed.
                         If parents.Count > 1 Then
-                            OnPropertyChanged(Me, PivotTableEvents.MemberDeleted, parents)
+                            OnPropertyChanged(Me, PivotTableEvents.MultiCellSelected, parents)
                         End If
                     End If
                 End If
