@@ -1960,9 +1960,11 @@ Namespace C1.Win.C1FlexGrid
         Private Sub DrawCellAt(g As Graphics, row As Integer, col As Integer, rect As Rectangle)
             Dim style = GetCellStyleDisplay(row, col)
             If IsSelected(row, col) Then
-                Dim hs As New CellStyle("", style, Me)
+                ' Coloured before it joins the grid, so painting a selected cell asks no new paint.
+                Dim hs As New CellStyle("", style, Nothing)
                 hs.BackColor = Styles.Highlight.BackColor
                 hs.ForeColor = Styles.Highlight.ForeColor
+                hs.mGrid = Me
                 style = hs
             End If
             Dim text = GetDataDisplay(row, col)
