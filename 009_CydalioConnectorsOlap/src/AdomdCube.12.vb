@@ -103,7 +103,7 @@ Partial Public Class AdomdCube
 
                         Case SearchConditionTypeEnum.first
 
-                            ' The numeric casts 1 to 4 map first, last, greaterthan and
+                            ' The numeric casts 1, 2, 3 and 0 map first, last, greaterthan and
                             ' equalto onto MemberFilterType. The same mapping is repeated in
                             ' the multi-condition loop and both places must stay in step.
                             mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
@@ -140,7 +140,7 @@ Partial Public Class AdomdCube
                                                                 mAdomdLevel, _
                                                                 mSearchCondition.PropertyName, _
                                                                 mSearchCondition.SearchValue, _
-                                                                CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
+                                                                CType(0, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
                                                                 mSearchCondition.MaxCount, _
                                                                 MyInludeMemberProperties)
 
@@ -299,7 +299,7 @@ Partial Public Class AdomdCube
                                                                     mAdomdLevel, _
                                                                     mSearchCondition.PropertyName, _
                                                                     mSearchCondition.SearchValue, _
-                                                                    CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
+                                                                    CType(0, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
                                                                     mSearchCondition.MaxCount, _
                                                                     MyInludeMemberProperties)
 
@@ -309,7 +309,7 @@ Partial Public Class AdomdCube
                                                                         mAdomdLevel, _
                                                                         mSearchCondition.PropertyName, _
                                                                         mSearchCondition.SearchValue, _
-                                                                        CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
+                                                                        CType(0, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
                                                                         mSearchCondition.MaxCount, _
                                                                         MyInludeMemberProperties)
 

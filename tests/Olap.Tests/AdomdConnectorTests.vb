@@ -44,4 +44,17 @@ Public Class AdomdConnectorTests
         Assert.Equal({"Silver", "Red"}, MyChildren.Select(Function(M) M.CustomMemberProperties.Single(Function(P) P.Name = "Color").Value.ToString()).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub AnEqualToSearchForANameNoMemberHasFindsNoMember()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
+
+        Dim MyQuarters As Cydalio.Connectors.Olap.Level = MyCube.Dimensions("[Date]").Hierarchies(0).Levels(2)
+        Dim MyConditions As New SearchConditions()
+        MyConditions.Add(New SearchCondition(MyQuarters, SearchOperatorTypeEnum.OperatorNone, SearchConditionTypeEnum.EqualTo, "Q5 2023", 10))
+        Assert.Empty(MyCube.Members(MyConditions))
+    End Sub
+
 End Class
