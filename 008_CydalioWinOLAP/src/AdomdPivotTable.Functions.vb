@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
 
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * MaxValue * 0.01 Then
+                            If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Value < objIconSetRule.Value2 * MaxValue * 0.01 Then
                                 SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
