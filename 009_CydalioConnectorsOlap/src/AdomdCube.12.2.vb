@@ -26,6 +26,8 @@ Partial Public Class AdomdCube
 
         'build MDX command with a calculated measure holding the first level property of the child level
         '------------------------------------------------------------------------------------------------
+        ' A member on the lowest level has no child level and so no children.
+        If MyParentMember.Level.Next Is Nothing Then Return New Members
         MyCmd = String.Empty
         ' The same MyMeasure string is used in the WITH clause and in the SELECT on axis 0, so
         ' the two must stay identical. Its name comes from CreateUniqueName.

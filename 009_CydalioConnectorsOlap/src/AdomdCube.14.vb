@@ -27,6 +27,8 @@ Partial Public Class AdomdCube
         Dim _Level As Level
         Dim _CellSet As CellSet
 
+        ' A member on the lowest level has no child level and so no children.
+        If MyParentMember.ParentLevel.ChildLevel Is Nothing Then Return New Members
         _MyMdx = String.Empty
         ' Each query fragment ends with "|", like every other fragment joined into the text that
         ' FormatMdx receives below.

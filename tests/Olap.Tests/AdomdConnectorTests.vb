@@ -57,4 +57,17 @@ Public Class AdomdConnectorTests
         Assert.Empty(MyCube.Members(MyConditions))
     End Sub
 
+    <Fact>
+    Public Sub AMemberOnTheLowestLevelHasNoChildren()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
+
+        ' Only the left-out AdomdCube.25 calls this overload, so it is reached as that file does.
+        Dim MyMonth As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName("[Date].[Calendar].[Month].&[2023-01]")
+        Dim MyGet As Reflection.MethodInfo = GetType(AdomdCube).GetMethod("GetAdomdMembersbyCellSet", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(Cydalio.Connectors.Olap.Member)}, Nothing)
+        Assert.Empty(CType(MyGet.Invoke(MyCube, {MyMonth}), Members))
+    End Sub
+
 End Class
