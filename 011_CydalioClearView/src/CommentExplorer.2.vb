@@ -272,8 +272,8 @@ Partial Public Class CommentExplorer
     End Function
 
     ''' <summary>
-    ''' Writes the text to the comment file as UTF-16, then loads that file back as RTF; any failure
-    ''' is swallowed.
+    ''' Writes the text to the comment file as ANSI, then loads that file back, as RTF when the text
+    ''' starts with "{\rtf" and as plain text otherwise; any failure is swallowed.
     ''' </summary>
     Private Sub OpenFile(ByVal MyComments As String)
         Dim MyCheck As Boolean
@@ -287,7 +287,7 @@ Partial Public Class CommentExplorer
                 Exit Sub
             End If
 
-            MyFile = New StreamWriter(Me.CommentFile, False, System.Text.Encoding.Unicode)
+            MyFile = New StreamWriter(Me.CommentFile, False, System.Text.Encoding.Default)
 
             MyFile.Write(MyComments)
             MyFile.Close()
@@ -297,7 +297,7 @@ Partial Public Class CommentExplorer
             MyCheck = IO.File.Exists(Me.CommentFile)
 
             If MyCheck Then
-                Me.RTBComments.LoadFile(Me.CommentFile, RichTextBoxStreamType.RichText)
+                Me.RTBComments.LoadFile(Me.CommentFile, If(MyComments.StartsWith("{\rtf"), RichTextBoxStreamType.RichText, RichTextBoxStreamType.PlainText))
             End If
 
         Catch Exp As Exception
