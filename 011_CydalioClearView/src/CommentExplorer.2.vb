@@ -203,9 +203,9 @@ Partial Public Class CommentExplorer
 
             MyFileStream = MyFile.OpenRead
             If MyFileStream.CanRead Then
-                ' Decoded as UTF-16, the encoding OpenFile(String) uses when writing the comment
-                ' file.
-                MyStreamReader = New StreamReader(MyFileStream, System.Text.Encoding.Unicode)
+                ' Decoded as ANSI, the encoding of the RTF that SaveFile and OpenFile(String) write
+                ' to the comment file.
+                MyStreamReader = New StreamReader(MyFileStream, System.Text.Encoding.Default)
                 MyReturn = MyStreamReader.ReadToEnd
             End If
 

@@ -62,6 +62,19 @@ Public Class CommentExplorerTests
         Assert.DoesNotContain("Bikes", mvarWindow.CurrentDocument.Comments)
     End Sub
 
+    ''' <summary>
+    ''' A comment saved through the explorer's work file, once that file is made, keeps its text (RichTextBox writes the
+    ''' RTF file in ANSI, and it was read back as UTF-16: unreadable).
+    ''' </summary>
+    <Fact>
+    Public Sub ACommentSavedThroughTheWorkFileKeepsItsText()
+        Assert.EndsWith("CPComments.rtf", mvarWindow.CommentExplorer.CommentFile)
+        FindAll(Of RichTextBox)(mvarWindow.CommentExplorer).Single().Text = "Bikes sell best"
+        Dim MyComment As String = CStr(GetType(CommentExplorer).GetMethod("SaveAndGetComment", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(mvarWindow.CommentExplorer, Nothing))
+        Assert.StartsWith("{\rtf", MyComment)
+        Assert.Contains("Bikes sell best", MyComment)
+    End Sub
+
     ''' <summary>Answers the window's next cell note dialog with this text and Accept.</summary>
     Private Shared Sub AnswerNote(ByVal MyText As String)
         Dim MyTimer As New Timer With {.Interval = 100}
