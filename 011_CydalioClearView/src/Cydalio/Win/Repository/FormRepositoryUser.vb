@@ -160,10 +160,10 @@ Public Class FormRepositoryUser
                     mvarUser = mvarUserGroup.AddUser(txtName.Text, txtSystemName.Text, txtSystemDomain.Text, txtSystemAccount.Text, txtDescription.Text, "")
                 Else
                     guestDomain = "GUEST"
-                    ' For a display name of "Ann", the account becomes "GUEST\Ann".
-                    guestAccount = guestDomain & "\" & txtName.Text
+                    ' For a guest name of "Ann", the account becomes "GUEST\Ann".
+                    guestAccount = guestDomain & "\" & txtGuestName.Text
 
-                    mvarUser = mvarUserGroup.AddUser(txtName.Text, txtName.Text, guestDomain, guestAccount, txtDescription.Text, txtGuestPassword.Text)
+                    mvarUser = mvarUserGroup.AddUser(txtName.Text, txtGuestName.Text, guestDomain, guestAccount, txtDescription.Text, txtGuestPassword.Text)
                 End If
             End If
 
