@@ -231,6 +231,24 @@ Public Class DistributionRibbonTests
         Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
+    ''' <summary>Range Data of Quantity less 7 by month: a range whose cells sum to zero shows no % Range for them, as % Set shows none for a zero sum.</summary>
+    <Fact>
+    Public Sub RangeDataShowsNoRangePercentForARangeThatSumsToZero()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "WITH MEMBER [Measures].[Net] AS [Measures].[Quantity] - 7 SELECT {[Measures].[Net]} ON COLUMNS, {[Date].[Calendar].[Month].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        ChooseTheMeasureInItsDialog(WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonSplitButton)(mvarWindow, "RBDistributionSelected"))
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionRun").PerformClick()
+
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionShowRangeData").PerformClick()
+
+        Dim MyZero As IDistributionRange = mvarWindow.DistributionAnalysis.Ranges.First(Function(g) g.Cells.Count > 0 AndAlso g.Sum = 0)
+        Dim MyData As C1.Win.C1FlexGrid.C1FlexGrid = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(mvarWindow.DistributionExplorer).Single(Function(g) g.Name = "GridRangeAnalysis")
+        Dim MyRows As Integer() = Enumerable.Range(MyData.Rows.Fixed, MyData.Rows.Count - MyData.Rows.Fixed).Where(Function(r) Not MyData.Rows(r).IsNode AndAlso CStr(MyData(r, 1)) = MyZero.Caption).ToArray()
+        Assert.Equal(MyZero.Cells.Count, MyRows.Length)
+        Assert.All(MyRows, Sub(r) Assert.Null(MyData(r, 4)))
+    End Sub
+
     ''' <summary>Executes Quantity by month, picks Quantity on the Distribution Analysis tab, runs it and opens the explorer's Range Data; gives the tab's items.</summary>
     Private Function RunAndOpenTheRangeData() As List(Of C1.Win.C1Ribbon.RibbonItem)
         Me.ExecuteMonthlyQuantities()
