@@ -169,7 +169,8 @@ Partial Public Class Graph3DStyleSource
                 Case PivotGraphSelectedStyleEnum.ChartLabels
                     CboSelectedArea.SelectedIndex = 6
                 Case PivotGraphSelectedStyleEnum.Axis
-                    CboSelectedArea.SelectedIndex = 7
+                    ' The 3D graph's axes belong to its chart area and have no item of their own.
+                    CboSelectedArea.SelectedIndex = 1
             End Select
 
             Dim myItem As Object = CboSelectedArea.SelectedItem

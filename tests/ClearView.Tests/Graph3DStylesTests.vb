@@ -49,4 +49,21 @@ Public Class Graph3DStylesTests
         Assert.True(MyRedraws > 0)
     End Sub
 
+    ''' <summary>The 3D graph styles explorer opened on the Axis style shows the chart area, which holds the 3D graph's axes, and loads its style.</summary>
+    <Fact>
+    Public Sub TheAxisStyleOpensTheChartAreaStyleInThe3DStylesExplorer()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBPivotGraph3D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph3D = mvarWindow.PivotGraph3D
+        MyGraph.ChartArea.Style.BackColor = Drawing.Color.Khaki
+
+        GetType(Cydalio.ClearView.Graph3DStylesExplorer).GetMethod("InitialiseStyles", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mvarWindow.Graph3DStylesExplorer, New Object() {MyGraph, Cydalio.ClearView.PivotGraphSelectedStyleEnum.Axis})
+
+        Dim MyItems As C1.Win.C1InputPanel.InputComponent() = FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(mvarWindow.Graph3DStylesExplorer).SelectMany(Function(p) p.Items.Cast(Of C1.Win.C1InputPanel.InputComponent)()).ToArray()
+        Assert.Equal("ChartArea", CType(MyItems.Single(Function(i) i.Name = "CboSelectedArea"), C1.Win.C1InputPanel.InputComboBox).SelectedItem?.Text)
+        Assert.Equal(Drawing.Color.Khaki.ToArgb(), MyItems.Single(Function(i) i.Name = "ButtonBackcolor1").BackColor.ToArgb())
+    End Sub
+
 End Class
