@@ -50,7 +50,7 @@ Partial Public Class PowerDAXEditor
             Case DAXTableEvents.ExecutionError
                 If MyData IsNot Nothing Then
                     MyError = TryCast(MyData, ErrorInfo.ApplicationError)
-                    If Not String.IsNullOrEmpty(MyError.Description) Then
+                    If MyError IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyError.Description) Then
                         MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     End If
                 End If
