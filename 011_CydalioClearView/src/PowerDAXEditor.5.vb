@@ -77,7 +77,7 @@ Partial Public Class PowerDAXEditor
 
         ' The drag data is accepted only as a one-element string array that holds the full type
         ' name of the dragged cube object.
-        sText = CType(e.Data.GetData(DataFormats.Text), String())
+        sText = TryCast(e.Data.GetData(DataFormats.Text), String())
 
         ' Cleared on every pass so it never keeps a name from an earlier drag-over.
         mvarDragItem = String.Empty

@@ -117,4 +117,16 @@ Public Class DAXEditorTests
         Assert.Equal(0, MyRows)
     End Sub
 
+    ''' <summary>Text dragged over the editor, such as a selection of DAX, is refused (read as a list of names, it threw InvalidCastException).</summary>
+    <Fact>
+    Public Sub TextDraggedOverTheEditorIsRefused()
+        Dim MyDrag As New DragEventArgs(New DataObject(DataFormats.Text, "EVALUATE 'Product'"), 0, 10, 10, DragDropEffects.All, DragDropEffects.Copy)
+        InDAXEditor(Sub(MyEditor)
+                        Dim MyArea As Control = CType(Member(MyEditor, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).ActiveTextAreaControl.TextArea
+                        GetType(Control).GetMethod("OnDragOver", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyArea, {MyDrag})
+                        CType(Member(MyEditor, "ButtonCancel"), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+                    End Sub)
+        Assert.Equal(DragDropEffects.None, MyDrag.Effect)
+    End Sub
+
 End Class
