@@ -76,19 +76,20 @@ Partial Public Class IconSetRuleSource
                             ' Value2 read below.
                             nudValue1.Value = CInt(CLng(iconSet.Rules(0).Value1))
                             nudValue2.Value = CInt(CLng(iconSet.Rules(0).Value2))
-                            ' Each operator image is assigned only on an exact match. If
-                            ' Operator1 holds none of the four values tested here, both
-                            ' operator buttons keep the images they already had.
+                            ' Each operator image is assigned only on an exact match: the
+                            ' lower-bound button from Operator1, the upper-bound button from
+                            ' Operator2. A button whose operator matches neither of its two
+                            ' values keeps the image it already had.
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             ' btnType changes only for Percent or Value. Any other Type leaves
@@ -111,10 +112,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -134,10 +135,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -157,10 +158,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -180,10 +181,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
@@ -208,10 +209,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Type = IconSetsRuleTypeEnum.Percent Then
@@ -231,10 +232,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -254,10 +255,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -277,10 +278,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -300,10 +301,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
@@ -329,10 +330,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(0).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Type = IconSetsRuleTypeEnum.Percent Then
@@ -352,10 +353,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(1).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -375,10 +376,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(2).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -398,10 +399,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(3).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -421,10 +422,10 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
+                            If iconSet.Rules(4).Operator2 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
