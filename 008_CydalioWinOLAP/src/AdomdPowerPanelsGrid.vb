@@ -525,8 +525,9 @@ Partial Public Class AdomdPowerPanelsGrid
                     End If
                 Next
 
-                If MyCurrent Is Nothing Then
-                    ' When no member is flagged Current, the first member is shown.
+                If MyCurrent Is Nothing AndAlso MyResult.RSData.RSMembers.Count > 0 Then
+                    ' When no member is flagged Current, the first member is shown; with no
+                    ' member at all the grid stays empty.
                     MyCurrent = MyResult.RSData.RSMembers(0)
                 End If
 

@@ -9,6 +9,22 @@ Imports Xunit
 ''' </summary>
 Public Class RankTrendTableTests
 
+    Private Class HostForm
+        Inherits Form
+        Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+
+        Public Table As Cydalio.Win.OLAP.RankTrendTable
+
+        Public Sub OnRankTrendTableEvents(ByRef MySender As Cydalio.Win.OLAP.RankTrendTable, ByVal MyProperty As Cydalio.Win.OLAP.RankTrendTableEvents, ByRef MyData As Object) Implements Cydalio.Win.OLAP.IRankTrendTableEvents.OnRankTrendTableEvents
+        End Sub
+
+        Public ReadOnly Property RankTrendTable As Cydalio.Win.OLAP.RankTrendTable Implements Cydalio.Win.OLAP.IRankTrendTableEvents.RankTrendTable
+            Get
+                Return Table
+            End Get
+        End Property
+    End Class
+
     <Fact>
     Public Sub TheTableRanksTheRowMembersInEachPeriod()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS FROM [Sales]")
@@ -41,6 +57,21 @@ Public Class RankTrendTableTests
             Assert.Equal({2.0, 3.0, 3.0, 3.0}, Enumerable.Range(0, 4).Select(Function(I) CDbl(MySeries(0).Y(I))).ToArray())
             Assert.Equal("Clothing", MyGraph.PivotGraphData.Legends(0).Value)
             Assert.Equal({"Q1 2023", "Q2 2023", "Q3 2023", "Q4 2023"}, MyGraph.PivotGraphData.DataLabels.Select(Function(L) L.Value).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheCurrentMemberGridOfATableWithNoMembersStaysEmpty()
+        Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS FROM [Sales]"), MyForm As New HostForm()
+            Dim MyData As New RSData(MySample.Table.QueryDataSource)
+            MyData.MeasureData.Add(New ParserObject(MySample.Table.QueryDataSource.Cube.Measures("[Measures].[Sales Amount]")))
+            MyForm.Table = Cydalio.Win.OLAP.AdomdRankTrendTable.CreateInstance(MySample.Table.QueryDataSource, MyData, Cydalio.Solutions.QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand)
+            Dim MyGrid As Cydalio.Win.OLAP.PowerPanelsGrid = Cydalio.Win.OLAP.AdomdPowerPanelsGrid.CreateInstance(Cydalio.Solutions.PowerPanelsGridType.RankCurrent)
+            MyForm.Controls.Add(MyGrid)
+
+            MyGrid.ExecuteQuery()
+
+            Assert.Equal(0, MyGrid.Rows.Count - MyGrid.Rows.Fixed)
         End Using
     End Sub
 
