@@ -96,7 +96,7 @@ Partial Public Class DistributionExplorer
             ' "12.50%". FormatNumber keeps two decimals, a leading zero, a minus sign instead of
             ' parentheses, and digit grouping. A range that sums to zero leaves the column empty.
             If __Range.Sum <> 0 Then
-              __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 4, FormatNumber(__DistributionCell.Value / __Range.Sum * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+                __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 4, FormatNumber(__DistributionCell.Value / __Range.Sum * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
             End If
             __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 3, __DataStyle)
             __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 4, __DataStyle)
