@@ -41,7 +41,7 @@ Partial Public Class DialogCubeConnection
 
             mvarServerName = MyDlg.ServerName
             InitialiseServers(mvarServerName)
-            CboServers.Text = mvarServerName
+            CboServers.Text = MyDlg.ServerName
         Else
             ' On cancel, the first entry is reselected if the list has one.
             bOK = (CboServers.SelectedIndex >= 0)

@@ -92,11 +92,11 @@ Partial Public Class FormSQLConnection
 
 			mvarServerName = mdlDialogSelectServer.ServerName
 
-			' InitialiseServers resets the text to the data source name or LOCALHOST, so the
-			' chosen server must be set after it.
+			' InitialiseServers resets the text, and through UpdateButtonStatus mvarServerName, to the
+			' data source name or LOCALHOST, so the chosen server must be set after it, from the dialog.
 			Call InitialiseServers(mvarServerName)
 
-			Me.CboServers.Text = mvarServerName
+			Me.CboServers.Text = mdlDialogSelectServer.ServerName
 		Else
 			' When browsing is cancelled, the selection returns to the first entry.
 			If Me.CboServers.SelectedIndex >= 0 Then
