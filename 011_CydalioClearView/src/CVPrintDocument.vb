@@ -286,7 +286,7 @@ Public Class CVPrintDocument
             oArea.Children.Add(oLogo)
 
             ' The text colour passed here is replaced by HeaderColor on the next line.
-            oText = New RenderText(Me.ReplaceMarker(mvarCVPageSettings.HeaderText), oHeaderFont, Color.Black, mvarCVPageSettings.HeaderAlignment)
+            oText = New RenderText(Me.ReplaceMarker(Me.GetText(mvarCVPageSettings.HeaderText)), oHeaderFont, Color.Black, mvarCVPageSettings.HeaderAlignment)
             oText.Style.TextColor = mvarCVPageSettings.HeaderColor
             oText.Style.TextAlignHorz = mvarCVPageSettings.HeaderAlignment
             oText.Style.TextAlignVert = C1.C1Preview.AlignVertEnum.Center
@@ -298,7 +298,7 @@ Public Class CVPrintDocument
             oLine.Line.Y1 = "height / 2"
             oLine.Line.Y2 = "height / 2"
 
-            oText = New RenderText(Me.ReplaceMarker(mvarCVPageSettings.HeaderText), oHeaderFont, Color.Black, mvarCVPageSettings.HeaderAlignment)
+            oText = New RenderText(Me.ReplaceMarker(Me.GetText(mvarCVPageSettings.HeaderText)), oHeaderFont, Color.Black, mvarCVPageSettings.HeaderAlignment)
             oText.Style.TextColor = mvarCVPageSettings.HeaderColor
             oText.Style.TextAlignHorz = mvarCVPageSettings.HeaderAlignment
             oText.Style.TextAlignVert = C1.C1Preview.AlignVertEnum.Center
@@ -352,7 +352,7 @@ Public Class CVPrintDocument
             oFooterFont = Me.CVPageSettings.FooterFont
         End If
 
-        oText = New RenderText(Me.ReplaceMarker(mvarCVPageSettings.FooterText), oFooterFont, Color.Black, mvarCVPageSettings.FooterAlignment)
+        oText = New RenderText(Me.ReplaceMarker(Me.GetText(mvarCVPageSettings.FooterText)), oFooterFont, Color.Black, mvarCVPageSettings.FooterAlignment)
         oText.Style.TextColor = mvarCVPageSettings.FooterColor
 
         oLine.Style.ShapeLine = New C1.C1Preview.LineDef("0.1mm", Color.Black)

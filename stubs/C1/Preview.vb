@@ -252,7 +252,7 @@ Namespace C1.C1Preview
             Children.Clear()
         End Sub
         ''' <summary>
-        ''' Writes the page fields of the area's texts (&amp;p the page's number, &amp;P the page count) for a page; with
+        ''' Writes the page tags of the area's texts ([@@PageNo@@] the page's number, [@@PageCount@@] the page count) for a page; with
         ''' Nothing they stay fields, which each page fills in as it is drawn.
         ''' </summary>
         Public Sub ProcessPageFields(page As C1Page)
@@ -313,7 +313,7 @@ Namespace C1.C1Preview
         <ThreadStatic> Friend Shared DrawnPageNo, DrawnPageCount As Integer
         Friend Shared Function FillPageFields(text As String, pageNo As Integer, pageCount As Integer) As String
             If pageNo <= 0 Then Return text
-            Return text.Replace("&p", pageNo.ToString()).Replace("&P", pageCount.ToString())
+            Return text.Replace("[@@PageNo@@]", pageNo.ToString()).Replace("[@@PageCount@@]", pageCount.ToString())
         End Function
         Private Sub Paint(g As Graphics, r As RectangleF)
             Using sf As New StringFormat()
