@@ -124,10 +124,10 @@ Public Class RepositoryTests
         Member(MyWindow, "RBNewUsergroup").PerformClick()
     End Sub
 
-    ' The new user dialog's boxes: a guest user, not from Active Directory.
+    ' The new user dialog's boxes: a guest user, not from Active Directory, listed under its guest name.
     Private Sub TypeUser(ByVal MyDialog As Form)
         Member(MyDialog, "ChkAD").Checked = False
-        Member(MyDialog, "txtName").Text = "jane" & mvarName
+        Member(MyDialog, "txtName").Text = "Jane Doe " & mvarName
         Member(MyDialog, "txtGuestName").Text = "jane" & mvarName
         Member(MyDialog, "txtGuestPassword").Text = "secret"
     End Sub
