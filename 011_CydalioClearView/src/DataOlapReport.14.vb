@@ -243,9 +243,8 @@ Partial Public Class DataOlapReport
                                         memberDialog.ImageList16 = Me.ImageList16
                                         memberDialog.Initialize(olapLevel, conditions)
                                         memberDialog.ShowDialog()
-                                        ' The outcome recorded here is the one taken when the
-                                        ' search dialog was closed.
-                                        If searchDialog.DialogOk Then
+                                        ' A cancelled member dialog adds nothing.
+                                        If memberDialog.DialogOk Then
                                             filterMembers = memberDialog.ParserObjects
                                         End If
                                     End Using
