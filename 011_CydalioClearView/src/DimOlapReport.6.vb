@@ -112,10 +112,10 @@ Partial Public Class DimOlapReport
         MenuAddToRows.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.Rows)
         MenuAddToColumns.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.Columns)
         MenuAddToFilter.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.AxisIndexFilter)
-        ' Subcube placement is checked with GetMeasureAxis rather than the level axis, so it
-        ' is enabled regardless of the rows, columns or filter placement.
-        MyAttributeAxis = MyParserBuilder.GetMeasureAxis(MyMember.UniqueName)
-        MenuAddToSubcube.Enabled = (MyAttributeAxis = PivotAxisIndex.None OrElse MyAttributeAxis = PivotAxisIndex.Attributes)
+        ' Subcube placement is read separately, so it is enabled regardless of the rows,
+        ' columns or filter placement.
+        MyAttributeAxis = MyParserBuilder.GetSubcubeAxisIndex(MyMember.UniqueName)
+        MenuAddToSubcube.Enabled = (MyAttributeAxis = PivotAxisIndex.None OrElse MyAttributeAxis = PivotAxisIndex.AxisIndexSubcube)
 
         MenuAddToRows.DropDownItems.Clear()
         MenuAddToColumns.DropDownItems.Clear()
