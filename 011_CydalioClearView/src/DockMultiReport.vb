@@ -40,9 +40,9 @@ Partial Public Class DockMultiReport
 
 #Region "New"
     ''' <summary>
-    ''' Only reached through CreateInstance. Sheets are built before mvarLinkedParameters is
-    ''' assigned below, so the ProduceLinkedGrids event raised during the build runs before the
-    ''' linked parameters are set.
+    ''' Only reached through CreateInstance. mvarLinkedParameters is assigned before the sheets
+    ''' are built, so the ProduceLinkedGrids event raised during the build sees the linked
+    ''' parameters.
     ''' </summary>
     Private Sub New(ByRef MyOwnerForm As Form, ByVal MySolutionFile As SolutionFile)
         MyBase.New()
@@ -59,8 +59,6 @@ Partial Public Class DockMultiReport
         mvarSolution = mvarSolutionFile.Solution
         mvarAllowCascading = mvarSolutionFile.AllowCascading
 
-        Me.InitailiseControlState(ReportSheetTypes)
-
         ' Linked parameters are kept only when the list is non-empty; otherwise
         ' mvarLinkedParameters keeps whatever value it already had.
         If Not MyLinkedParameters Is Nothing Then
@@ -68,6 +66,8 @@ Partial Public Class DockMultiReport
                 mvarLinkedParameters = MyLinkedParameters
             End If
         End If
+
+        Me.InitailiseControlState(ReportSheetTypes)
 
         ' mvarFirstPass is cleared only after all sheets have been added.
         mvarFirstPass = False
