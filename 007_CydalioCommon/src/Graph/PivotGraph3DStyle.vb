@@ -370,6 +370,23 @@ Namespace Graph
             End Try
         End Sub
 
+        ''' <summary>
+        ''' A colour as BuildString writes it: "#" and the eight hex digits of ToArgb, so the alpha of a
+        ''' transparent colour is kept (Color.Red is written as #FFFF0000).
+        ''' </summary>
+        Friend Shared Function ColorToString(ByVal MyColor As Color) As String
+            Return "#" & MyColor.ToArgb.ToString("X8")
+        End Function
+
+        ''' <summary>
+        ''' Reads a colour that ColorToString wrote. A plain number, as older styles and views hold, is an
+        ''' OLE colour.
+        ''' </summary>
+        Friend Shared Function ColorFromString(ByVal MyValue As String) As Color
+            If MyValue.StartsWith("#") Then Return Color.FromArgb(Convert.ToInt32(MyValue.Substring(1), 16))
+            Return ColorTranslator.FromOle(XmlConvert.ToInt32(MyValue))
+        End Function
+
         Public Function BuildString() As String Implements IPivotGraph3DStyle.BuildString
             ' Produces text such as "Autowrap:true;BorderRounding:0;...;VerticalText:false;".
             ' Every entry ends with ";", including the last.
@@ -379,11 +396,10 @@ Namespace Graph
             ' XmlConvert writes "true" or "false", which XmlConvert.ToBoolean reads back.
             ' ToBoolean also accepts "1" and "0".
             lovBuild &= "Autowrap:" & XmlConvert.ToString(Me.Autowrap) & ";"
-            ' Colours are written as "#" and the eight hex digits of ToArgb, so the alpha of a
-            ' transparent colour is kept: Color.Red is written as #FFFF0000.
-            lovBuild &= "BackColor1:#" & Me.BackColor1.ToArgb.ToString("X8") & ";"
-            lovBuild &= "BackColor2:#" & Me.BackColor2.ToArgb.ToString("X8") & ";"
-            lovBuild &= "BorderColor:#" & Me.BorderColor.ToArgb.ToString("X8") & ";"
+            ' Colours keep their alpha (ColorToString).
+            lovBuild &= "BackColor1:" & ColorToString(Me.BackColor1) & ";"
+            lovBuild &= "BackColor2:" & ColorToString(Me.BackColor2) & ";"
+            lovBuild &= "BorderColor:" & ColorToString(Me.BorderColor) & ";"
             lovBuild &= "BorderRounding:" & Me.BorderRounding.ToString & ";"
             lovBuild &= "BorderStyle:" & Me.BorderStyle.ToString & ";"
             lovBuild &= "BorderWidth:" & Me.BorderWidth.ToString & ";"
@@ -393,7 +409,7 @@ Namespace Graph
             lovBuild &= "FontSize:" & Me.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";"
             lovBuild &= "FontStyle:" & CType(Me.Font.Style, System.Drawing.FontStyle).ToString & ";"
             lovBuild &= "GraphicsUnit:" & CType(Me.Font.Unit, System.Drawing.GraphicsUnit).ToString & ";"
-            lovBuild &= "ForeColor:#" & Me.ForeColor.ToArgb.ToString("X8") & ";"
+            lovBuild &= "ForeColor:" & ColorToString(Me.ForeColor) & ";"
             lovBuild &= "Gradient:" & Me.Gradient.ToString & ";"
             lovBuild &= "Hatch:" & Me.Hatch.ToString & ";"
             lovBuild &= "ImageAlignment:" & Me.ImageAlignment.ToString & ";"
@@ -594,30 +610,28 @@ Namespace Graph
                                 ls(i) = ls(i).Replace("BackColor1:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    ' "#" and hex digits are the ARGB that BuildString writes. A
-                                    ' plain number, as older styles hold, is an OLE colour.
-                                    myBackcolor1 = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
+                                    myBackcolor1 = ColorFromString(ls(i))
                                 End If
 
                             Case ls(i).Contains("BackColor2:")
                                 ls(i) = ls(i).Replace("BackColor2:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myBackColor2 = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
+                                    myBackColor2 = ColorFromString(ls(i))
                                 End If
 
                             Case ls(i).Contains("ForeColor:")
                                 ls(i) = ls(i).Replace("ForeColor:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myForeColor = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
+                                    myForeColor = ColorFromString(ls(i))
                                 End If
 
                             Case ls(i).Contains("BorderColor:")
                                 ls(i) = ls(i).Replace("BorderColor:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myBorderColor = If(ls(i).StartsWith("#"), Color.FromArgb(Convert.ToInt32(ls(i).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(ls(i))))
+                                    myBorderColor = ColorFromString(ls(i))
                                 End If
 
                             Case ls(i).Contains("BorderRounding:")

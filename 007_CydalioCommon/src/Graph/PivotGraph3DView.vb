@@ -317,14 +317,14 @@ Public Class PivotGraph3DView
         lReturn = ""
         MyValue = lReturn
         MyValue = MyValue & "AutoFit:" & XmlConvert.ToString(mvarAutoFit) & ";"
-        ' Colours go as "#" and the hex digits of ToArgb, so a transparent back colour stays so.
-        MyValue = MyValue & "BackColor:#" & mvarBackColor.ToArgb.ToString("X8") & ";"
+        ' Colours keep their alpha, so a transparent back colour stays so.
+        MyValue = MyValue & "BackColor:" & PivotGraph3DStyle.ColorToString(mvarBackColor) & ";"
         MyValue = MyValue & "Boxed:" & XmlConvert.ToString(mvarBoxed) & ";"
         MyValue = MyValue & "CeilingC:" & XmlConvert.ToString(mvarCeilingC) & ";"
         MyValue = MyValue & "CeilingZ:" & XmlConvert.ToString(mvarCeilingZ) & ";"
         MyValue = MyValue & "FloorC:" & XmlConvert.ToString(mvarFloorC) & ";"
         MyValue = MyValue & "FloorZ:" & XmlConvert.ToString(mvarFloorZ) & ";"
-        MyValue = MyValue & "ForeColor:#" & mvarForeColor.ToArgb.ToString("X8") & ";"
+        MyValue = MyValue & "ForeColor:" & PivotGraph3DStyle.ColorToString(mvarForeColor) & ";"
         MyValue = MyValue & "IsInteractive:" & XmlConvert.ToString(mvarIsInteractive) & ";"
         MyValue = MyValue & "Perspective:" & XmlConvert.ToString(mvarPerspective) & ";"
         MyValue = MyValue & "RotationX:" & XmlConvert.ToString(mvarRotationX) & ";"
@@ -396,8 +396,7 @@ Public Class PivotGraph3DView
                             MyData(I) = MyData(I).Replace("BackColor:", "")
                             MyData(I) = MyData(I).Replace(";", "")
                             If MyData(I) <> "" Then
-                                ' A plain number, as older views hold, is an OLE colour.
-                                lBackColor = If(MyData(I).StartsWith("#"), Color.FromArgb(Convert.ToInt32(MyData(I).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(MyData(I))))
+                                lBackColor = PivotGraph3DStyle.ColorFromString(MyData(I))
                             End If
                         Case MyData(I).Contains("Boxed:")
                             MyData(I) = MyData(I).Replace("Boxed:", "")
@@ -433,7 +432,7 @@ Public Class PivotGraph3DView
                             MyData(I) = MyData(I).Replace("ForeColor:", "")
                             MyData(I) = MyData(I).Replace(";", "")
                             If MyData(I) <> "" Then
-                                lForeColor = If(MyData(I).StartsWith("#"), Color.FromArgb(Convert.ToInt32(MyData(I).Substring(1), 16)), ColorTranslator.FromOle(XmlConvert.ToInt32(MyData(I))))
+                                lForeColor = PivotGraph3DStyle.ColorFromString(MyData(I))
                             End If
                         Case MyData(I).Contains("IsInteractive:")
                             MyData(I) = MyData(I).Replace("IsInteractive:", "")
